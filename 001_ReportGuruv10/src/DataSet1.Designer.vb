@@ -4,6 +4,20 @@ Option Explicit On
 Partial Public Class DataSet1
     Inherits Global.System.Data.DataSet
 
+    Private tablemyinfo As myinfoDataTable
+
+    Public Sub New()
+        MyBase.New()
+        Me.tablemyinfo = New myinfoDataTable
+        MyBase.Tables.Add(Me.tablemyinfo)
+    End Sub
+
+    Public ReadOnly Property myinfo() As myinfoDataTable
+        Get
+            Return Me.tablemyinfo
+        End Get
+    End Property
+
     Public Delegate Sub activityRowChangeEventHandler(ByVal sender As Object, ByVal e As activityRowChangeEvent)
 
     Public Delegate Sub bureauRowChangeEventHandler(ByVal sender As Object, ByVal e As bureauRowChangeEvent)
@@ -31,6 +45,164 @@ Partial Public Class DataSet1
     Partial Public Class myinfoDataTable
         Inherits Global.System.Data.DataTable
         Implements Global.System.Collections.IEnumerable
+
+        Private columnADD1 As Global.System.Data.DataColumn
+
+        Private columnADD2 As Global.System.Data.DataColumn
+
+        Private columnCITY As Global.System.Data.DataColumn
+
+        Private columnemail As Global.System.Data.DataColumn
+
+        Private columnfax As Global.System.Data.DataColumn
+
+        Private columnid As Global.System.Data.DataColumn
+
+        Private columnname1 As Global.System.Data.DataColumn
+
+        Private columnname2 As Global.System.Data.DataColumn
+
+        Private columnphone As Global.System.Data.DataColumn
+
+        Private columnreg_key As Global.System.Data.DataColumn
+
+        Private columnssn As Global.System.Data.DataColumn
+
+        Private columnSTATE As Global.System.Data.DataColumn
+
+        Private columnZIP As Global.System.Data.DataColumn
+
+        Friend Sub New()
+            MyBase.New("myinfo")
+            Me.InitClass()
+        End Sub
+
+        Friend ReadOnly Property ADD1Column() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnADD1
+            End Get
+        End Property
+
+        Friend ReadOnly Property ADD2Column() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnADD2
+            End Get
+        End Property
+
+        Friend ReadOnly Property CITYColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnCITY
+            End Get
+        End Property
+
+        Friend ReadOnly Property emailColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnemail
+            End Get
+        End Property
+
+        Friend ReadOnly Property faxColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnfax
+            End Get
+        End Property
+
+        Friend ReadOnly Property idColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnid
+            End Get
+        End Property
+
+        Friend ReadOnly Property name1Column() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnname1
+            End Get
+        End Property
+
+        Friend ReadOnly Property name2Column() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnname2
+            End Get
+        End Property
+
+        Friend ReadOnly Property phoneColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnphone
+            End Get
+        End Property
+
+        Friend ReadOnly Property reg_keyColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnreg_key
+            End Get
+        End Property
+
+        Friend ReadOnly Property ssnColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnssn
+            End Get
+        End Property
+
+        Friend ReadOnly Property STATEColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnSTATE
+            End Get
+        End Property
+
+        Friend ReadOnly Property ZIPColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnZIP
+            End Get
+        End Property
+
+        Public Event myinfoRowChanging As myinfoRowChangeEventHandler
+
+        Public Event myinfoRowChanged As myinfoRowChangeEventHandler
+
+        Public Event myinfoRowDeleting As myinfoRowChangeEventHandler
+
+        Public Event myinfoRowDeleted As myinfoRowChangeEventHandler
+
+        Public Overridable Function GetEnumerator() As Global.System.Collections.IEnumerator Implements Global.System.Collections.IEnumerable.GetEnumerator
+            Return Me.Rows.GetEnumerator()
+        End Function
+
+        Private Sub InitClass()
+            Me.columnADD1 = New Global.System.Data.DataColumn("ADD1", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnADD1)
+            Me.columnADD2 = New Global.System.Data.DataColumn("ADD2", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnADD2)
+            Me.columnCITY = New Global.System.Data.DataColumn("CITY", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnCITY)
+            Me.columnemail = New Global.System.Data.DataColumn("email", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnemail)
+            Me.columnfax = New Global.System.Data.DataColumn("fax", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnfax)
+            Me.columnid = New Global.System.Data.DataColumn("id", GetType(Integer), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnid)
+            Me.columnname1 = New Global.System.Data.DataColumn("name1", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnname1)
+            Me.columnname2 = New Global.System.Data.DataColumn("name2", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnname2)
+            Me.columnphone = New Global.System.Data.DataColumn("phone", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnphone)
+            Me.columnreg_key = New Global.System.Data.DataColumn("reg_key", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnreg_key)
+            Me.columnssn = New Global.System.Data.DataColumn("ssn", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnssn)
+            Me.columnSTATE = New Global.System.Data.DataColumn("STATE", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnSTATE)
+            Me.columnZIP = New Global.System.Data.DataColumn("ZIP", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.Columns.Add(Me.columnZIP)
+        End Sub
+
+        Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
+            Return New myinfoRow(builder)
+        End Function
+
+        Protected Overrides Function GetRowType() As Global.System.Type
+            Return GetType(myinfoRow)
+        End Function
 
         Protected Overrides Sub OnRowChanged(ByVal e As Global.System.Data.DataRowChangeEventArgs)
             MyBase.OnRowChanged(e)
@@ -332,6 +504,114 @@ Partial Public Class DataSet1
     End Class
 
     <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class activityRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class bureauRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class creditorRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class letter_templatesRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
     Public Class myinfoRowChangeEvent
         Inherits Global.System.EventArgs
 
@@ -346,6 +626,195 @@ Partial Public Class DataSet1
         End Sub
 
         Public ReadOnly Property Row() As myinfoRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class reasonRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class reportQueueRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class statusRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class typeRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class vactRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class vtransactionRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
+            Get
+                Return Me.eventRow
+            End Get
+        End Property
+
+        Public ReadOnly Property Action() As Global.System.Data.DataRowAction
+            Get
+                Return Me.eventAction
+            End Get
+        End Property
+    End Class
+
+    <Global.System.Diagnostics.DebuggerStepThrough()> _
+    Public Class vcreditorRowChangeEvent
+        Inherits Global.System.EventArgs
+
+        Private eventRow As Global.System.Data.DataRow
+
+        Private eventAction As Global.System.Data.DataRowAction
+
+        Public Sub New(ByVal row As Global.System.Data.DataRow, ByVal action As Global.System.Data.DataRowAction)
+            MyBase.New()
+            Me.eventRow = row
+            Me.eventAction = action
+        End Sub
+
+        Public ReadOnly Property Row() As Global.System.Data.DataRow
             Get
                 Return Me.eventRow
             End Get
