@@ -19,5 +19,18 @@ namespace MindFusion.MasterChart
       /// Flag for whether this mark has already been taken into account.
       /// </summary>
       public bool    Considered;
+
+      /// <summary>
+      /// Resets this mark to an empty one: no number, coordinate, text or brush.
+      /// </summary>
+      public void Initialize()
+      {
+          Number = 0;
+          ShortNumber = 0;
+          Coordinate = PointF.Empty;
+          Text = "";
+          AxisDataBrush = null;
+          Considered = false;
+      }
   }
 }

@@ -11,6 +11,31 @@ namespace MindFusion.MasterChart
     public class AxisSettings
     {
 		/// <summary>
+		/// Initializes the settings with the defaults the properties declare. No limits, delta or
+		/// division coefficient are set, and the dates of the range are equal.
+		/// </summary>
+		public AxisSettings()
+		{
+			axisDelta = double.NaN;
+			axisLabel = "";
+			axisLength = 0;
+			rotationAngle = 0;
+			currencyCode = "";
+			currencyMark = "";
+			labelSpan = 5;
+			maxValue = double.NaN;
+			minValue = double.NaN;
+			timeSpan = new TimeSpan(1,0,0,0,0);
+			dateTimeFormat = "d";
+			divisionCoef = double.NaN;
+			divisionLabel = "";
+			numFormat = NumberFormat.Fixed_point;
+			axisLabelType = AxisLabelType.AutoScale;
+			labelPosition = AxisLabelPosition.Center;
+			labelOrientation = AxisLabelOrientation.Vertical;
+		}
+
+		/// <summary>
 		/// Like every setter in this class, this one fires InnerValueChanged only when the value
 		/// actually changes. Reassigning the current value causes no redraw.
 		/// </summary>

@@ -29,5 +29,23 @@ namespace MindFusion.MasterChart
       public  PointF	yLabelCoord;		  // Left top coordinate of the y label.
       public  PointF	topLabelCoord;		  // Left top coordinate of the top label.
       public  PointF	innerLabelCoord;	  // Left top coordinate of the inner label.
+
+      /// <summary>
+      /// Initializes the bar: new empty lists, empty labels, zero width and top position.
+      /// </summary>
+      internal void InitializeBar()
+      {
+          topLeftPoints = new ArrayList();
+          heights = new ArrayList();
+          brushes = new BrushList();
+          topBrushes = new ArrayList();
+          tops = new ArrayList();
+          width = 0;
+          topPosition = 0;
+          xLabel = "";
+          yLabel = "";
+          topLabel = "";
+          innerLabel = "";
+      }
   };
 }

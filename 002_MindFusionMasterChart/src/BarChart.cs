@@ -572,6 +572,7 @@ namespace MindFusion.MasterChart
 			// reset the calculated fields
 			this.barWidthCalc = 0;
 			this.distBtwBarsCalc = 0;
+			this.distBtwBarSeriesCalc = 0;
 
             // The trial notice is drawn at the bottom left of the drawing area, last, so it sits
             // above the bars.
@@ -1222,6 +1223,41 @@ namespace MindFusion.MasterChart
 		}
 
 		/// <summary>
+		/// Draws the upper side of a horizontal 3D bar, along its length.
+		/// </summary>
+		/// <param name="brush">The brush of the bar.</param>
+		/// <param name="topLeft">The top left point of the bar.</param>
+		/// <param name="width">The width of the bar.</param>
+		/// <param name="length">The length of the bar.</param>
+		private void drawHor3DSidePart(Brush brush, PointF topLeft, float width, float length) 
+		{
+			float depth = depth3D / 2;
+			float sinus = (float)Math.Sin(Math.PI / 4);
+			drawFace(new SolidBrush(ControlPaint.Light(getBrushColor(brush))), new PointF[] {
+				topLeft,
+				new PointF(topLeft.X + length, topLeft.Y),
+				new PointF(topLeft.X + length + depth, topLeft.Y - sinus * depth),
+				new PointF(topLeft.X + depth, topLeft.Y - sinus * depth)});
+		}
+
+		/// <summary>
+		/// Draws the end of a horizontal 3D bar.
+		/// </summary>
+		/// <param name="brush">The brush of the bar.</param>
+		/// <param name="end">The top point of the bar's end.</param>
+		/// <param name="width">The width of the bar.</param>
+		private void drawHor3DTop(Brush brush, PointF end, float width) 
+		{
+			float depth = depth3D / 2;
+			float sinus = (float)Math.Sin(Math.PI / 4);
+			drawFace(new SolidBrush(ControlPaint.Dark(getBrushColor(brush))), new PointF[] {
+				end,
+				new PointF(end.X + depth, end.Y - sinus * depth),
+				new PointF(end.X + depth, end.Y + width - sinus * depth),
+				new PointF(end.X, end.Y + width)});
+		}
+
+		/// <summary>
 		/// Draws the inner and top labels.
 		/// </summary>
 		private void drawInnerAndTopLabel() 
@@ -1489,6 +1525,41 @@ namespace MindFusion.MasterChart
 		}
 
 		/// <summary>
+		/// Draws the right side of a vertical 3D bar.
+		/// </summary>
+		/// <param name="brush">The brush of the bar.</param>
+		/// <param name="topLeft">The top left point of the bar.</param>
+		/// <param name="width">The width of the bar.</param>
+		/// <param name="length">The length of the bar.</param>
+		private void drawVert3DSidePart(Brush brush, PointF topLeft, float width, float length) 
+		{
+			float depth = depth3D / 2;
+			float sinus = (float)Math.Sin(Math.PI / 4);
+			drawFace(new SolidBrush(ControlPaint.Dark(getBrushColor(brush))), new PointF[] {
+				new PointF(topLeft.X + width, topLeft.Y),
+				new PointF(topLeft.X + width + depth, topLeft.Y - sinus * depth),
+				new PointF(topLeft.X + width + depth, topLeft.Y + length - sinus * depth),
+				new PointF(topLeft.X + width, topLeft.Y + length)});
+		}
+
+		/// <summary>
+		/// Draws the top of a vertical 3D bar.
+		/// </summary>
+		/// <param name="brush">The brush of the bar.</param>
+		/// <param name="top">The top left point of the bar's top.</param>
+		/// <param name="width">The width of the bar.</param>
+		private void drawVert3DTop(Brush brush, PointF top, float width) 
+		{
+			float depth = depth3D / 2;
+			float sinus = (float)Math.Sin(Math.PI / 4);
+			drawFace(new SolidBrush(ControlPaint.Light(getBrushColor(brush))), new PointF[] {
+				top,
+				new PointF(top.X + width, top.Y),
+				new PointF(top.X + width + depth, top.Y - sinus * depth),
+				new PointF(top.X + depth, top.Y - sinus * depth)});
+		}
+
+		/// <summary>
 		/// Gets a color from the given brush.
 		/// </summary>
 		/// <param name="brush">The brush to get a color from.</param>
@@ -1626,6 +1697,46 @@ namespace MindFusion.MasterChart
                     drawBrush.Dispose();
                 }
             }
+		}
+
+		/// <summary>
+		/// Draws the 3D wall of the x, y or y2 axis, filled with the axis shadow brush, and 
+		/// its grid.
+		/// </summary>
+		/// <param name="axisType">The type of the axis.</param>
+		/// <param name="startPoint">The start point.</param>
+		/// <param name="endPoint">The end point.</param>
+		private void draw3DAxes(AxisType axisType, PointF startPoint, PointF endPoint) 
+		{
+			// the wall is as deep as the grid drawn on it
+			float distToDraw = depth3D/2;
+			if(barType == BarType.Summary3D) 
+			{ 
+				distToDraw *= summaryValuesHolder.Count + 1;
+			}
+			float sinus = (float)Math.Sin(Math.PI / 4);
+			drawFace(axisShadowBrush, new PointF[] {
+				startPoint,
+				endPoint,
+				new PointF(endPoint.X + distToDraw, endPoint.Y - sinus * distToDraw),
+				new PointF(startPoint.X + distToDraw, startPoint.Y - sinus * distToDraw)});
+
+			drawGridAxis(axisType, startPoint, endPoint);
+		}
+
+		/// <summary>
+		/// Fills a face of a 3D bar or axis and outlines it with the axis pen.
+		/// </summary>
+		/// <param name="brush">The brush to fill the face with.</param>
+		/// <param name="points">The corners of the face.</param>
+		private void drawFace(Brush brush, PointF[] points) 
+		{
+			System.Drawing.Brush newBrush = brush.CreateGdiBrush(ChartRect);
+			System.Drawing.Pen newAxisPen = axisPen.CreateGdiPen();
+			g.FillPolygon(newBrush, points);
+			g.DrawPolygon(newAxisPen, points);
+			newBrush.Dispose();
+			newAxisPen.Dispose();
 		}
 
 		/// <summary>

@@ -328,6 +328,305 @@ namespace MindFusion.MasterChart
 			return org;
 		}
 
+		// prepares one bar for each value of the first data set
+		private void prepareSingleVertBars()
+		{
+			for(int i=0; i<((ArrayList)chart.YData[0]).Count; i++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[i];
+				chart.bars.Add(makeBar(xData, (AxisData)chart.YAxisData[i], xData.AxisDataBrush, 0, 0, i));
+			}
+		}
+
+		// prepares one bar for each value of the first data set
+		private void prepareSingleHorBars()
+		{
+			for(int i=0; i<((ArrayList)chart.XData[0]).Count; i++)
+			{
+				AxisData yData = (AxisData)chart.YAxisData[i];
+				chart.bars.Add(makeBar((AxisData)chart.XAxisData[i], yData, yData.AxisDataBrush, 0, 0, i));
+			}
+		}
+
+		// prepares the bars of all data sets, one set after the other, with a series gap
+		// after each set
+		private void prepareDataGroupsVertBars()
+		{
+			int point = 0;
+			for(int set=0; set<chart.YData.Count; set++)
+			{
+				int count = ((ArrayList)chart.YData[set]).Count;
+				for(int i=0; i<count; i++, point++)
+				{
+					AxisData xData = (AxisData)chart.XAxisData[point];
+					AxisData yData = (AxisData)chart.YAxisData[point];
+					float offset = set*chart.distBtwBarSeriesCalc + point*(chart.barWidthCalc+chart.distBtwBarsCalc);
+					Bar bar = makeBar(xData, yData, xData.AxisDataBrush, offsetCorrection(xData, yData, offset), set, i);
+					setClusterLabel(ref bar, set, i, count);
+					chart.bars.Add(bar);
+				}
+			}
+		}
+
+		// prepares the bars of all data sets, one set after the other, with a series gap
+		// after each set
+		private void prepareDataGroupsHorBars()
+		{
+			int point = 0;
+			for(int set=0; set<chart.XData.Count; set++)
+			{
+				int count = ((ArrayList)chart.XData[set]).Count;
+				for(int i=0; i<count; i++, point++)
+				{
+					AxisData xData = (AxisData)chart.XAxisData[point];
+					AxisData yData = (AxisData)chart.YAxisData[point];
+					float offset = set*chart.distBtwBarSeriesCalc + point*(chart.barWidthCalc+chart.distBtwBarsCalc);
+					Bar bar = makeBar(xData, yData, yData.AxisDataBrush, offsetCorrection(xData, yData, offset), set, i);
+					setClusterLabel(ref bar, set, i, count);
+					chart.bars.Add(bar);
+				}
+			}
+		}
+
+		// prepares for each value of the first data set its bar, followed by one bar for each
+		// summary value, with a series gap after each group
+		private void prepareGroupVertBars()
+		{
+			// as many places for bars in a group as calculateVertChartSettings gives it
+			int groupBars = chart.summaryValues.Count + 1 + chart.customSummaries.Count;
+			float step = chart.barWidthCalc + chart.distBtwBarsCalc;
+			for(int i=0; i<((ArrayList)chart.YData[0]).Count; i++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[i];
+				AxisData yData = (AxisData)chart.YAxisData[i];
+				float offset = i*(groupBars*step + chart.distBtwBarSeriesCalc);
+				chart.bars.Add(makeBar(xData, yData, xData.AxisDataBrush, offsetCorrection(xData, yData, offset), 0, i));
+				for(int j=0; j<chart.summaryValuesHolder.Count; j++)
+				{
+					AxisData summary = (AxisData)chart.summaryValuesHolder[j];
+					Bar bar = makeBar(xData, summary, summary.AxisDataBrush, offsetCorrection(xData, yData, offset + (j+1)*step), 0, -1);
+					// DrawSummary labels the summary values and the value bar labels the group
+					bar.xLabel = "";
+					bar.yLabel = "";
+					chart.bars.Add(bar);
+				}
+			}
+		}
+
+		// prepares for each value of the first data set its bar, followed by one bar for each
+		// summary value, with a series gap after each group
+		private void prepareGroupHorBars()
+		{
+			int groupBars = chart.summaryValues.Count + 1 + chart.customSummaries.Count;
+			float step = chart.barWidthCalc + chart.distBtwBarsCalc;
+			for(int i=0; i<((ArrayList)chart.XData[0]).Count; i++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[i];
+				AxisData yData = (AxisData)chart.YAxisData[i];
+				float offset = i*(groupBars*step + chart.distBtwBarSeriesCalc);
+				chart.bars.Add(makeBar(xData, yData, yData.AxisDataBrush, offsetCorrection(xData, yData, offset), 0, i));
+				for(int j=0; j<chart.summaryValuesHolder.Count; j++)
+				{
+					AxisData summary = (AxisData)chart.summaryValuesHolder[j];
+					Bar bar = makeBar(summary, yData, summary.AxisDataBrush, offsetCorrection(summary, yData, offset + (j+1)*step), 0, -1);
+					bar.xLabel = "";
+					bar.yLabel = "";
+					chart.bars.Add(bar);
+				}
+			}
+		}
+
+		// prepares one bar for each value of the first data set, split at the summary values
+		// that lie between the axis and the value
+		private void prepareVertSummaryBars()
+		{
+			sortSummaryVals();
+			for(int i=0; i<((ArrayList)chart.YData[0]).Count; i++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[i];
+				AxisData yData = (AxisData)chart.YAxisData[i];
+				Bar bar = makeBar(xData, yData, null, 0, 0, i);
+				foreach(AxisData part in summaryParts(yData))
+					addBarPart(ref bar, xData, part, part.AxisDataBrush, 0);
+				if(chart.BarType==BarType.Summary3DStacked)
+					calculateStackedBarTop(ref bar);
+				chart.bars.Add(bar);
+			}
+		}
+
+		// prepares one bar for each value of the first data set, split at the summary values
+		// that lie between the axis and the value
+		private void prepareHorSummaryBars()
+		{
+			sortSummaryVals();
+			for(int i=0; i<((ArrayList)chart.XData[0]).Count; i++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[i];
+				AxisData yData = (AxisData)chart.YAxisData[i];
+				Bar bar = makeBar(xData, yData, null, 0, 0, i);
+				foreach(AxisData part in summaryParts(xData))
+					addBarPart(ref bar, part, yData, part.AxisDataBrush, 0);
+				if(chart.BarType==BarType.Summary3DStacked)
+					calculateStackedBarTop(ref bar);
+				chart.bars.Add(bar);
+			}
+		}
+
+		// prepares the clustered bars: position m shows value m / n of set m % n, so that a
+		// cluster holds one value of each of the n sets, with a series gap after each cluster
+		private void prepareClusteredVertBars()
+		{
+			int sets = chart.YData.Count;
+			for(int m=0; m<chart.YAxisData.Count; m++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[m];
+				AxisData yData = (AxisData)chart.YAxisData[m];
+				float offset = m/sets*chart.distBtwBarSeriesCalc + m*(chart.barWidthCalc+chart.distBtwBarsCalc);
+				Bar bar = makeBar(xData, yData, xData.AxisDataBrush, offsetCorrection(xData, yData, offset), m%sets, m/sets);
+				setClusterLabel(ref bar, m/sets, m%sets, sets);
+				chart.bars.Add(bar);
+			}
+		}
+
+		// prepares the clustered bars: position m shows value m / n of set m % n, so that a
+		// cluster holds one value of each of the n sets, with a series gap after each cluster
+		private void prepareClusteredHorBars()
+		{
+			int sets = chart.XData.Count;
+			for(int m=0; m<chart.XAxisData.Count; m++)
+			{
+				AxisData xData = (AxisData)chart.XAxisData[m];
+				AxisData yData = (AxisData)chart.YAxisData[m];
+				float offset = m/sets*chart.distBtwBarSeriesCalc + m*(chart.barWidthCalc+chart.distBtwBarsCalc);
+				Bar bar = makeBar(xData, yData, yData.AxisDataBrush, offsetCorrection(xData, yData, offset), m%sets, m/sets);
+				setClusterLabel(ref bar, m/sets, m%sets, sets);
+				chart.bars.Add(bar);
+			}
+		}
+
+		// makes the bar of a point: its axis, inner and top labels and, given a brush, its part
+		// from the axis to the value; set and index choose the custom label (-1: none)
+		private Bar makeBar(AxisData xData, AxisData yData, Brush brush, float wCorrect, int set, int index)
+		{
+			Bar bar = new Bar();
+			bar.InitializeBar();
+			if(brush!=null)
+				addBarPart(ref bar, xData, yData, brush, wCorrect);
+			PointF org = calculateTopLeft(xData, yData, wCorrect);
+			float width = chart.barWidthCalc;
+			bar.width = width;
+			bar.xLabel = xData.Text;
+			bar.yLabel = yData.Text;
+			bar.xLabelCoord = xData.Coordinate;
+			bar.yLabelCoord = yData.Coordinate;
+			double number;
+			// Near puts the inner label at the axis end of the bar, Far at its value end; the top
+			// label stands TopLabelOffset beyond the value end
+			if(chart.Horizontal)
+			{
+				number = xData.Number;
+				float axis = chart.YAxis_StartCoord.X;
+				float val = xData.Coordinate.X;
+				bar.yLabelCoord.Y = org.Y + width/2;
+				bar.innerLabelCoord = new PointF(axis + (val-axis)*(int)chart.InnerLabelAlignment/2, org.Y + width/2);
+				bar.topLabelCoord = new PointF(val + (val<axis ? -1 : 1)*chart.TopLabelOffset, org.Y + width/2);
+			}
+			else
+			{
+				number = yData.Number;
+				float axis = chart.XAxis_StartCoord.Y;
+				float val = yData.Coordinate.Y;
+				bar.xLabelCoord.X = org.X + width/2;
+				bar.innerLabelCoord = new PointF(org.X + width/2, axis + (val-axis)*(int)chart.InnerLabelAlignment/2);
+				bar.topLabelCoord = new PointF(org.X + width*(int)chart.TopLabelAlignment/2, val + (val>axis ? 1 : -1)*chart.TopLabelOffset);
+			}
+			bar.innerLabel = getLabelText(chart.InnerLabelType, chart.getInnerLabelsArray(), set, index, number);
+			bar.topLabel = getLabelText(chart.TopLabelType, chart.getTopLabelsArray(), set, index, number);
+			return bar;
+		}
+
+		// adds to the bar a part from the axis to the value of xData (horizontal) or yData
+		// (vertical)
+		private void addBarPart(ref Bar bar, AxisData xData, AxisData yData, Brush brush, float wCorrect)
+		{
+			bar.topLeftPoints.Add(calculateTopLeft(xData, yData, wCorrect));
+			if(chart.Horizontal)
+				bar.heights.Add(Math.Abs(xData.Coordinate.X - chart.YAxis_StartCoord.X));
+			else
+				bar.heights.Add(Math.Abs(yData.Coordinate.Y - chart.XAxis_StartCoord.Y));
+			bar.brushes.Add(brush);
+			// a stacked bar has one top only, set by calculateStackedBarTop
+			if(chart.BarType!=BarType.Summary3DStacked)
+				bar.tops.Add(calculateTop(xData, yData, wCorrect));
+		}
+
+		// gives the text of an inner or top label of the given label type
+		private string getLabelText(BarLabelType type, ArrayList labels, int set, int index, double number)
+		{
+			if(type==BarLabelType.BarData)
+				return chart.formatNumber(number, chart.Horizontal ? AxisType.XAxis : AxisType.YAxis);
+			if(type==BarLabelType.CustomText && index>=0)
+				return ((ArrayList)labels[set])[index].ToString();
+			if(type==BarLabelType.Percents)
+			{
+				// the share of the value in the sum of its data set, as the pie chart gives it
+				double total = 0;
+				foreach(double val in (ArrayList)(chart.Horizontal ? chart.XData : chart.YData)[set])
+					total += Math.Abs(val);
+				return (total>0 ? number/total : 0).ToString("P2");
+			}
+			return "";
+		}
+
+		// gives the wCorrect that puts a bar offset pixels from the start of the category axis
+		private float offsetCorrection(AxisData xData, AxisData yData, float offset)
+		{
+			float dist = xData.Coordinate.X - ((AxisData)chart.XAxis_AxisData[0]).Coordinate.X;
+			if(chart.Horizontal)
+				dist = ((AxisData)chart.YAxis_AxisData[0]).Coordinate.Y - yData.Coordinate.Y;
+			return dist - offset - chart.distBtwBarsCalc - chart.barWidthCalc;
+		}
+
+		// puts the label of a cluster of count bars on its first bar (at the start, middle or end
+		// of the cluster as ClustLabelAlignment says) and clears the axis label of the others
+		private void setClusterLabel(ref Bar bar, int cluster, int pos, int count)
+		{
+			AxisSettings settings = chart.Horizontal ? chart.YAxisSettings : chart.XAxisSettings;
+			if(chart.ClusterLabels.Count==0 || settings.AxisLabelType!=AxisLabelType.CustomText)
+				return;
+			string label = "";
+			if(pos==0 && cluster<chart.ClusterLabels.Count)
+				label = chart.ClusterLabels[cluster].ToString();
+			PointF org = (PointF)bar.topLeftPoints[0];
+			float length = count*(chart.barWidthCalc+chart.distBtwBarsCalc) - chart.distBtwBarsCalc;
+			if(chart.Horizontal)
+			{
+				bar.yLabel = label;
+				bar.yLabelCoord.Y = org.Y + bar.width - length/2;
+			}
+			else
+			{
+				bar.xLabel = label;
+				bar.xLabelCoord.X = org.X + length*(int)chart.ClustLabelAlignment/2;
+			}
+		}
+
+		// gathers the value and the summary values between the axis and the value, largest
+		// first, so that the smaller parts are drawn over the larger
+		private ArrayList summaryParts(AxisData data)
+		{
+			ArrayList parts = new ArrayList();
+			parts.Add(data);
+			foreach(AxisData summary in chart.summaryValuesHolder)
+			{
+				if(summary.Number*data.Number>0 && Math.Abs(summary.Number)<Math.Abs(data.Number))
+					parts.Add(summary);
+			}
+			completeSummaryCascBar(ref parts, data);
+			sortBarParts(ref parts);
+			return parts;
+		}
+
         #endregion
 
 		#region Bar Calculation
@@ -579,7 +878,7 @@ namespace MindFusion.MasterChart
                 chart.xGridCoords.Add(new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y + chart.yAxisLengthCalc));
                 chart.xGridCoords.Add(new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y));
             }
-            else if (chart.GridType == GridType.Custom)
+            else if (chart.GridType == GridType.Crossed)
             {
                 PointF end = new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y + chart.yAxisLengthCalc);
                 PointF start = new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y);
@@ -1128,8 +1427,7 @@ namespace MindFusion.MasterChart
 			// Half of Depth3D is reserved per 3D layer.
 			chart.depth3DSpace = chart.Depth3D/2;
 			bool sumType=false;
-			// BarType is tested as bit flags. Any summary type matches.
-			if((chart.BarType &(BarType.Summary2D|BarType.Summary3DStacked|BarType.Summary3D))>0)
+			if((chart.BarType==BarType.Summary2D)||(chart.BarType==BarType.Summary3DStacked)||(chart.BarType==BarType.Summary3D))
 				sumType = true;
 			// Summary charts stack one depth layer per series, per summary value and per custom
 			// summary, so the space scales with that total.

@@ -149,6 +149,84 @@ namespace MindFusion.MasterChart
 		#endregion
 
 		#region initialize
+		/// <summary>
+		/// Creates the lists, settings, palette, pens, brushes and number formats every chart
+		/// reads. Fonts and brushes get the defaults of the Windows Forms controls. The background
+		/// brushes stay null, so no background is painted until one is set.
+		/// </summary>
+		protected Chart()
+		{
+			colors = new SortedList();
+			fillColors(ref colors);
+			initalizeArraysData();
+
+			xData = new ArrayList();
+			yData = new ArrayList();
+			y2Data = new ArrayList();
+			data = new ArrayList();
+			xLabels = new ArrayList();
+			yLabels = new ArrayList();
+			y2Labels = new ArrayList();
+			legendLabels = new ArrayList();
+			summaryValues = new ArrayList();
+			customSummaries = new ArrayList();
+
+			xAxisSettings = new AxisSettings();
+			yAxisSettings = new AxisSettings();
+			y2AxisSettings = new AxisSettings();
+			axisPen = new Pen(Color.Black);
+
+			titleText = "";
+			subTitleText = "";
+			titleFont = new Font("Times New Roman", 16, GraphicsUnit.Point);
+			subTitleFont = new Font("Times New Roman", 14, FontStyle.Regular, GraphicsUnit.Point);
+			labelFont = new Font("Times New Roman", 12, FontStyle.Regular, GraphicsUnit.Pixel);
+			legendFont = new Font("Times New Roman", 10, FontStyle.Regular, GraphicsUnit.Point);
+			titleBrush = new SolidBrush(Color.Black);
+			subTitleBrush = new SolidBrush(Color.Black);
+			dataBrush = new SolidBrush(Color.Black);
+			legendBrush = new SolidBrush(Color.Black);
+			maxLegendWidth = 100;
+
+			// The per-draw lists exist before the first draw too, for the derived constructors
+			// and for ClearData.
+			InitializeData();
+		}
+
+		/// <summary>
+		/// Resets what a draw adds to or calculates: legends, summary and axis label data, point
+		/// coordinates, dates, the size and the axis positions and lengths. The user's data,
+		/// settings, pens and brushes are kept.
+		/// </summary>
+		protected void InitializeData()
+		{
+			legends = new ArrayList();
+			summaryValuesHolder = new ArrayList();
+
+			XAxis_AxisData = new ArrayList();
+			YAxis_AxisData = new ArrayList();
+			Y2Axis_AxisData = new ArrayList();
+			XAxisData = new ArrayList();
+			YAxisData = new ArrayList();
+			Y2AxisData = new ArrayList();
+			Coordinates = new ArrayList();
+			Coordinates2 = new ArrayList();
+			xDateTime = new ArrayList();
+			yDateTime = new ArrayList();
+			y2DateTime = new ArrayList();
+
+			size = SizeF.Empty;
+			XAxis_StartCoord = PointF.Empty;
+			YAxis_StartCoord = PointF.Empty;
+			Y2Axis_StartCoord = PointF.Empty;
+			zeroCoord = PointF.Empty;
+			xAxisLengthCalc = 0;
+			yAxisLengthCalc = 0;
+			depth3DSpace = 0;
+			Y2DataSize = SizeF.Empty;
+			y2ExplLabelsSize = SizeF.Empty;
+		}
+
 		protected void initalizeArraysData()
 		{
 			ChPens = new PenList();
@@ -960,7 +1038,7 @@ namespace MindFusion.MasterChart
 			StringFormat myFormat;
 			PointF drawingCoord;
 
-			if(xAxisSettings.LabelPosition == AxisLabelPosition.LeftHorizontal)
+			if(xAxisSettings.LabelPosition == AxisLabelPosition.Begin)
 			{
 				myFormat = new StringFormat();
 				myFormat.Alignment = StringAlignment.Far;
@@ -1006,7 +1084,7 @@ namespace MindFusion.MasterChart
 				}
 			}
 
-			if(yAxisSettings.LabelPosition == AxisLabelPosition.LeftHorizontal)
+			if(yAxisSettings.LabelPosition == AxisLabelPosition.Begin)
 			{
 				divisionLabelSize= (SizeF)chartMeasurer.calculateTextSize(yAxisSettings.DivisionLabel, labelFont);
 				axisLabelSize= (SizeF)chartMeasurer.calculateTextSize(yAxisSettings.AxisLabel, labelFont);
@@ -1033,7 +1111,7 @@ namespace MindFusion.MasterChart
 				myFormat = new StringFormat();
 				myFormat.Alignment = StringAlignment.Center;
 				myFormat.LineAlignment=StringAlignment.Center;
-				if(yAxisSettings.LabelOrientation == AxisLabelOrientation.Horizontal)
+				if(yAxisSettings.LabelOrientation == AxisLabelOrientation.Vertical)
 				{
 					// With the DirectionVertical flag, GDI+ turns the text sideways, so the
 					// measured rectangle is used with its width and height as measured for that
@@ -1102,7 +1180,7 @@ namespace MindFusion.MasterChart
 			{
 				divisionLabelSize= (SizeF)chartMeasurer.calculateTextSize(y2AxisSettings.DivisionLabel, labelFont);
 				axisLabelSize= (SizeF)chartMeasurer.calculateTextSize(y2AxisSettings.AxisLabel, labelFont);
-                if(y2AxisSettings.LabelPosition == AxisLabelPosition.LeftHorizontal)
+                if(y2AxisSettings.LabelPosition == AxisLabelPosition.Begin)
                 {
 				myFormat = new StringFormat();
 
@@ -1129,7 +1207,7 @@ namespace MindFusion.MasterChart
 					myFormat = new StringFormat();
 					myFormat.Alignment = StringAlignment.Center;
 					myFormat.LineAlignment=StringAlignment.Center;
-					if(y2AxisSettings.LabelOrientation == AxisLabelOrientation.Horizontal)
+					if(y2AxisSettings.LabelOrientation == AxisLabelOrientation.Vertical)
 					{
 						myFormat.FormatFlags = StringFormatFlags.DirectionVertical;
 						//mirrors
@@ -2170,7 +2248,7 @@ namespace MindFusion.MasterChart
 		{
 			// On a bar chart, the category axis keeps the raw magnitude with no rounding. That
 			// axis is X when the chart is vertical and Y when it is horizontal.
-			if(ChType==ChartTypes.BarChart)
+			if(ChType==ChartTypes.Bar)
 			{
                 if(type==AxisType.XAxis && horizontal==false)
 				{
@@ -2548,7 +2626,7 @@ namespace MindFusion.MasterChart
 		{
 			// For bar charts the summarized axis follows the orientation: horizontal bars
 			// summarize X and vertical bars summarize Y. This overrides the user's SummarizeXData.
-			if(this.ChType==ChartTypes.BarChart)
+			if(this.ChType==ChartTypes.Bar)
 			{
 				if(this.horizontal == true)
 				{
@@ -3010,7 +3088,7 @@ namespace MindFusion.MasterChart
 				}
 				else
 				{
-					foreach(System.Collections.ArrayList list in xData)
+					foreach(System.Collections.ArrayList list in data)
 					{
 						size+=list.Count;
 					}

@@ -207,6 +207,77 @@ namespace MindFusion.MasterChart
 			return res;
 		}
 
+		/// <summary>
+		/// Measures the labels of an axis before its length is calculated: the longest tick text
+		/// for auto-scale labels, the longest data, custom or date text for the other label types
+		/// and nothing for empty labels. The summary labels are measured too; on an auto-scale
+		/// axis that shows them, their band is added to the label band.
+		/// </summary>
+		/// <param name="axisType">XAxis, YAxis or YAxis2</param>
+		/// <param name="delimiters">The values of the axis ticks.</param>
+		internal void calculateDataSize(AxisType axisType, double[] delimiters)
+		{
+			chart.summarySize = calculateSummarySize(chart.summaryValuesHolder, chart.SummarizeXData);
+
+			AxisLabelType ALType;
+			IList data, labels, dates;
+			if(axisType == AxisType.XAxis)
+			{
+				ALType = chart.xAxisSettings.AxisLabelType;
+				data = chart.XData;
+				labels = chart.XLabels;
+				dates = chart.xDateTime;
+			}
+			else if(axisType == AxisType.YAxis)
+			{
+				ALType = chart.yAxisSettings.AxisLabelType;
+				data = chart.YData;
+				labels = chart.YLabels;
+				dates = chart.yDateTime;
+			}
+			else
+			{
+				ALType = chart.Y2AxisSettings.AxisLabelType;
+				data = chart.Y2Data;
+				labels = chart.Y2Labels;
+				dates = chart.y2DateTime;
+			}
+
+			// Empty labels leave the list empty and measure 0.
+			ArrayList texts = new ArrayList();
+			if(ALType == AxisLabelType.AutoScale)
+				texts.AddRange(delimiters);
+			else if(ALType == AxisLabelType.ChartData)
+				foreach(ArrayList list in data)
+					texts.AddRange(list);
+			else if(ALType == AxisLabelType.CustomText)
+				foreach(ArrayList list in labels)
+					texts.AddRange(list);
+			else if(ALType == AxisLabelType.DateTime)
+				foreach(ArrayList list in dates)
+					texts.AddRange(list);
+
+			SizeF dataSize = calculateLongestTextSize(axisType, texts);
+
+			// The preparers of the other label types add the summary band themselves.
+			if(axisType == AxisType.XAxis)
+			{
+				chart.XDataSize = dataSize;
+				if(ALType == AxisLabelType.AutoScale && chart.SummarizeXData)
+					chart.XDataSize.Height += chart.summarySize.Height;
+			}
+			else if(axisType == AxisType.YAxis)
+			{
+				chart.YDataSize = dataSize;
+				if(ALType == AxisLabelType.AutoScale && !chart.SummarizeXData)
+					chart.YDataSize.Width += chart.summarySize.Width;
+			}
+			else
+			{
+				chart.Y2DataSize = dataSize;
+			}
+		}
+
 		internal float calculateAxisSize(AxisType axisType, double[] axDelimiters, ArrayList data)
 		{
 			float theLength = 0f;
@@ -1887,7 +1958,7 @@ namespace MindFusion.MasterChart
 				// For Start or End placement the captions stack vertically above each other. Other
 				// positions place them side by side, so there the widths add and the height is the
 				// taller one.
-				if(chart.YAxisSettings.LabelPosition == AxisLabelPosition.Start || chart.YAxisSettings.LabelPosition == AxisLabelPosition.End)
+				if(chart.YAxisSettings.LabelPosition == AxisLabelPosition.Begin || chart.YAxisSettings.LabelPosition == AxisLabelPosition.End)
 				{
 					SizeF axisLabel = new SizeF(0, 0);
 					SizeF divisionLabel = new SizeF(0, 0);
@@ -1919,7 +1990,7 @@ namespace MindFusion.MasterChart
 				{
 					// Side-placed Y captions are measured either as rotated text or as a column of
 					// single characters, depending on LabelOrientation.
-					if(chart.YAxisSettings.LabelOrientation == AxisLabelOrientation.Horizontal)
+					if(chart.YAxisSettings.LabelOrientation == AxisLabelOrientation.Vertical)
 					{
 						measurements = measureString(chart.yAxisSettings.AxisLabel, chart.LabelFont, 0, true, false);
 						measurements2 = measureString(chart.yAxisSettings.DivisionLabel, chart.LabelFont, 0, true, false);
@@ -1950,7 +2021,7 @@ namespace MindFusion.MasterChart
 			}
 			else
 			{
-				if(chart.Y2AxisSettings.LabelPosition == AxisLabelPosition.Start || chart.Y2AxisSettings.LabelPosition == AxisLabelPosition.End)
+				if(chart.Y2AxisSettings.LabelPosition == AxisLabelPosition.Begin || chart.Y2AxisSettings.LabelPosition == AxisLabelPosition.End)
 				{
 					measurements = measureString(chart.Y2AxisSettings.AxisLabel, chart.LabelFont, 0, false, false);
 					if(chart.Y2AxisSettings.DivisionLabel.Length > 0)
@@ -1975,7 +2046,7 @@ namespace MindFusion.MasterChart
 				}
 				else
 				{
-					if(chart.Y2AxisSettings.LabelOrientation == AxisLabelOrientation.Horizontal)
+					if(chart.Y2AxisSettings.LabelOrientation == AxisLabelOrientation.Vertical)
 					{
 						measurements = measureString(chart.Y2AxisSettings.AxisLabel, chart.LabelFont, 0, true, false);
 						measurements2 = measureString(chart.Y2AxisSettings.DivisionLabel, chart.LabelFont, 0, true, false);
@@ -2013,7 +2084,7 @@ namespace MindFusion.MasterChart
 		/// <param name="data">Array List with the strings to be measured</param>
 		/// <param name="axisType">XAxis, YAxis or YAxis2</param>
 		/// <returns>SizeF with dimensions of the longest string.</returns>
-		internal SizeF calculateLongestTextSize(AxisType axisType, ArrayList data)
+		internal SizeF calculateLongestTextSize(AxisType axisType, IList data)
 		{
             // Only X labels rotate. Y and Y2 labels are measured flat, with angle 0.
             float angle = 0;
@@ -2489,6 +2560,47 @@ namespace MindFusion.MasterChart
 		}
 
 		/// <summary>
+		/// Lays out a legend from (0,0): one square and one text per label, top to bottom, with 5
+		/// pixels between and around them and between each square and its text. Labels wider than
+		/// MaxLegendWidth are wrapped. Each square gets the chart brush of its index.
+		/// </summary>
+		internal void prepareAndCalculateLegend(ref Legend legend)
+		{
+			legend.TopLeftPoint = new PointF(0, 0);
+			legend.LabelsTopLeftPoints = new ArrayList(legend.Labels.Count);
+			legend.Brushes = new BrushList();
+			legend.SquareHeight = chart.LegendFont.GetHeight(chart.ChartGraphics);
+
+			ArrayList labels = new ArrayList(legend.Labels.Count);
+			float textWidth = 0;
+			float y = 5;
+			for(int i=0; i<legend.Labels.Count; i++)
+			{
+				string label = legend.Labels[i].ToString();
+				SizeF labelSize = calculateTextSize(label, chart.LegendFont);
+				if(labelSize.Width > chart.MaxLegendWidth)
+				{
+					// An empty result means the label fits or nothing fits; it is kept then.
+					string wrapped = splitWordsInLongTexts(label, (int)chart.MaxLegendWidth, chart.LegendFont);
+					if(wrapped.Length > 0)
+					{
+						label = wrapped;
+						labelSize = calculateTextSize(label, chart.LegendFont);
+					}
+				}
+				labels.Add(label);
+				legend.LabelsTopLeftPoints.Add(new PointF(5, y));
+				legend.Brushes.Add(chart.ChartBrushes[i % chart.ChartBrushes.Count]);
+
+				if(labelSize.Width > textWidth)
+					textWidth = labelSize.Width;
+				y += Math.Max(labelSize.Height, legend.SquareHeight) + 5;
+			}
+			legend.Labels = labels;
+			legend.Size = new SizeF(legend.SquareHeight + textWidth + 15, y);
+		}
+
+		/// <summary>
 		/// Correcting the legend coordinates with applied offset of axes.
 		/// </summary>
 		internal void correctLegendCoordsWithOffset(float xOffset, float yOffset, ref Legend legend)
@@ -2541,14 +2653,14 @@ namespace MindFusion.MasterChart
 				if(chart.XData.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.XData;
+						datas = chart.getXDataArray();
 					else
 						datas.Add(chart.XData[0]);
 				}
 				else if(chart.YData.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.YData;
+						datas = chart.getYDataArray();
 					else
 						datas.Add(chart.YData[0]);
 					yData = true;
@@ -2596,14 +2708,14 @@ namespace MindFusion.MasterChart
 				if(chart.YData.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.YData;
+						datas = chart.getYDataArray();
 					else
 						datas.Add(chart.YData[0]);
 				}
 				else if(chart.XData.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.XData;
+						datas = chart.getXDataArray();
 					else
 						datas.Add(chart.XData[0]);
 					yData = true;
@@ -2647,14 +2759,14 @@ namespace MindFusion.MasterChart
 				if(chart.Y2Data.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.Y2Data;
+						datas = chart.getY2DataArray();
 					else
 						datas.Add(chart.Y2Data[0]);
 				}
 				else if(chart.YData.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.YData;
+						datas = chart.getYDataArray();
 					else
 						datas.Add(chart.YData[0]);
 					yData = true;
@@ -2662,7 +2774,7 @@ namespace MindFusion.MasterChart
 				else if(chart.XData.Count > 0)
 				{
 					if(isBarComplex)
-						datas = chart.XData;
+						datas = chart.getXDataArray();
 					else
 						datas.Add(chart.XData[0]);
 					yData = true;

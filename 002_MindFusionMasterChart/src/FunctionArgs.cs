@@ -50,5 +50,56 @@ public delegate float CalculateFunctionDelegate(float xValue, FunctionArgs e);
 				return argCount;
 			}
 		}
+
+		/// <summary>
+		/// Gets or sets the first X value the function is calculated for.
+		/// </summary>
+		public float StartValue
+		{
+			set
+			{
+				startValue = value;
+			}
+			get
+			{
+				return startValue;
+			}
+		}
+
+		private float startValue;
+
+		/// <summary>
+		/// Gets or sets the last X value the function is calculated for.
+		/// </summary>
+		public float EndValue
+		{
+			set
+			{
+				endValue = value;
+			}
+			get
+			{
+				return endValue;
+			}
+		}
+
+		private float endValue;
+
+		/// <summary>
+		/// Gets or sets the step between two X values the function is calculated for.
+		/// </summary>
+		public double FunctionDelta
+		{
+			set
+			{
+				functionDelta = value;
+			}
+			get
+			{
+				return functionDelta;
+			}
+		}
+
+		private double functionDelta;
 	}
 }

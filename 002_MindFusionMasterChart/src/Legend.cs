@@ -17,5 +17,18 @@ namespace MindFusion.MasterChart
       public   SizeF	    Size;               // The size of the legend.
       public  PointF	    TopLeftPoint;       // The left top corner of the legend.
       public   float	    SquareHeight;       // The height of the squares drawn.
+
+      /// <summary>
+      /// Gives the legend new, empty lists and an empty size and position.
+      /// </summary>
+      internal void InitalizeLegendData()
+      {
+          Labels = new ArrayList();
+          LabelsTopLeftPoints = new ArrayList();
+          Brushes = new BrushList();
+          Size = SizeF.Empty;
+          TopLeftPoint = PointF.Empty;
+          SquareHeight = 0;
+      }
   };
 }

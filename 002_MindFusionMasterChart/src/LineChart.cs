@@ -525,7 +525,7 @@ namespace MindFusion.MasterChart
 			
 			// Scatter types need marker pens and brushes before measuring and drawing; Y2 and
 			// summary sets are filled only if those series exist.
-			if(((lineType & LineTypes.Scatter) > 0) || ((lineType & LineTypes.XScatter) > 0) || ((lineType & LineTypes.YScatter) > 0))
+			if(((lineType & LineTypes.XYScatter) > 0) || ((lineType & LineTypes.XScatter) > 0) || ((lineType & LineTypes.YScatter) > 0))
 			{
 				chartMeasurer.performAddCalculation();
 
@@ -556,7 +556,7 @@ namespace MindFusion.MasterChart
 				lineMeasurer.prepareHorSummaryVals();
 			
 	
-			if (sortAreasBy == SortAreasBy.Max)	
+			if (sortAreasBy == SortAreasBy.MaxValue)	
 				lineMeasurer.sortLinesByMax();
 			else if(sortAreasBy == SortAreasBy.Sum)
 				lineMeasurer.sortLinesBySum();
@@ -623,7 +623,7 @@ namespace MindFusion.MasterChart
 				if (point.Y != XAxis_StartCoord.Y || line.containsZero)
 					isZeroHidden = true;
 
-				if ((lineType & LineTypes.Basic3D) > 0)
+				if ((lineType & LineTypes.Area3D) > 0)
 				{
 					// Each series is shifted back diagonally by half the depth per step from the
 					// front; the last series stays in place. Example: 3 lines, depth 10, series 0
@@ -632,7 +632,7 @@ namespace MindFusion.MasterChart
 					point.Y -= (((this.lines.Count - 1 - lineIndex) * depth3D)/2) * speed;
 				}
 
-				if (isZeroHidden && (lineType & LineTypes.Scatter) > 0)
+				if (isZeroHidden && (lineType & LineTypes.XYScatter) > 0)
 					drawLinePoint(point, lineIndex, (int)pointIndexes[i]);				
 
 				if (isZeroHidden == true && (lineType & LineTypes.XScatter) > 0)
@@ -665,13 +665,13 @@ namespace MindFusion.MasterChart
 				if (point.X != YAxis_StartCoord.X || line.containsZero)
 					isZeroHidden = true;				
 
-				if ((lineType & LineTypes.Basic3D) > 0)
+				if ((lineType & LineTypes.Area3D) > 0)
 				{
 					point.X += ((this.lines.Count - 1 - lineIndex) * depth3D)/2;
 					point.Y -= (((this.lines.Count - 1 - lineIndex) * depth3D)/2) * speed;	
 				}
 			
-				if (isZeroHidden && (lineType & LineTypes.Scatter) > 0)
+				if (isZeroHidden && (lineType & LineTypes.XYScatter) > 0)
 					drawLinePoint(point, lineIndex, (int)pointIndexes[i]);				
 
 				if (isZeroHidden == true && (lineType & LineTypes.XScatter) > 0)
@@ -680,6 +680,50 @@ namespace MindFusion.MasterChart
 				if (isZeroHidden == true && (lineType & LineTypes.YScatter) > 0)
 					drawLinePoint(new PointF(YAxis_StartCoord.X, point.Y), lineIndex, (int)pointIndexes[i]);
 			}
+		}
+
+		/// <summary>
+		/// Draws the marker of a point of a line at the given point, which is already shifted to
+		/// the line's depth: a circle, square, rhombus or triangle of the line's shape size, filled
+		/// with the line's shape brush for that point and outlined with its shape pen.
+		/// </summary>
+		private void drawLinePoint(PointF point, int lineIndex, int pointIndex)
+		{
+			Line line = (Line)this.lines[lineIndex];
+
+			System.Drawing.Brush brush = line.shapeBrushes[pointIndex % line.shapeBrushes.Count].CreateGdiBrush(ChartRect);
+			System.Drawing.Pen pen = line.shapePens[pointIndex % line.shapePens.Count].CreateGdiPen(ChartRect);
+
+			float half = line.shapeSize/2;
+			// The rhombus is the square turned by 45°, its corners size * sin 45° from the centre.
+			float corner = line.shapeSize * (float)Math.Sin(45 * Math.PI/180);
+
+			if (line.shape == Shape.Circle)
+			{
+				g.FillEllipse(brush, point.X - half, point.Y - half, line.shapeSize, line.shapeSize);
+				g.DrawEllipse(pen, point.X - half, point.Y - half, line.shapeSize, line.shapeSize);
+			}
+			else if (line.shape == Shape.Square)
+			{
+				g.FillRectangle(brush, point.X - half, point.Y - half, line.shapeSize, line.shapeSize);
+				g.DrawRectangle(pen, point.X - half, point.Y - half, line.shapeSize, line.shapeSize);
+			}
+			else
+			{
+				PointF[] corners;
+				if (line.shape == Shape.Rhombus)
+					corners = new PointF[] {new PointF(point.X, point.Y - corner), new PointF(point.X + corner, point.Y),
+						new PointF(point.X, point.Y + corner), new PointF(point.X - corner, point.Y)};
+				else
+					corners = new PointF[] {new PointF(point.X, point.Y - half), new PointF(point.X + half, point.Y + half),
+						new PointF(point.X - half, point.Y + half)};
+
+				g.FillPolygon(brush, corners);
+				g.DrawPolygon(pen, corners);
+			}
+
+			brush.Dispose();
+			pen.Dispose();
 		}
 
 		/// <summary>
@@ -698,7 +742,7 @@ namespace MindFusion.MasterChart
 			{
 				PointF cur = line.coords[(int)indexes[i]];
 
-				if ((lineType & LineTypes.Basic3D) > 0)
+				if ((lineType & LineTypes.Area3D) > 0)
 				{	
 					cur.X += ((lines.Count - 1 - lineIndex)*depth3D)/2; 
 					cur.Y -= (((lines.Count - 1 - lineIndex)*depth3D)/2) * speed;
@@ -731,7 +775,7 @@ namespace MindFusion.MasterChart
 			{
 				PointF cur = line.coords[(int)indexes[i]];
 
-				if ((lineType & LineTypes.Basic3D) > 0)
+				if ((lineType & LineTypes.Area3D) > 0)
 				{	
 					cur.X += ((lines.Count - 1 - lineIndex)*depth3D)/2; 
 					cur.Y -= (((lines.Count - 1 - lineIndex)*depth3D)/2) * speed;
@@ -744,6 +788,139 @@ namespace MindFusion.MasterChart
 				g.DrawLines(pen, points);
 
 			pen.Dispose();
+		}
+
+		/// <summary>
+		/// Draws the area of a half of a line when the chart is vertical.
+		/// </summary>
+		private void drawVertArea(ArrayList indexes, int lineIndex)
+		{
+			fillArea(indexes, lineIndex, true, false);
+		}
+
+		/// <summary>
+		/// Draws the area of a half of a line when the chart is horizontal.
+		/// </summary>
+		private void drawHorArea(ArrayList indexes, int lineIndex)
+		{
+			fillArea(indexes, lineIndex, false, false);
+		}
+
+		/// <summary>
+		/// Draws the depth of the area of a half of a line when the chart is vertical.
+		/// </summary>
+		private void drawVertAreaShadow(ArrayList indexes, int lineIndex)
+		{
+			fillArea(indexes, lineIndex, true, true);
+		}
+
+		/// <summary>
+		/// Draws the depth of the area of a half of a line when the chart is horizontal.
+		/// </summary>
+		private void drawHorAreaShadow(ArrayList indexes, int lineIndex)
+		{
+			fillArea(indexes, lineIndex, false, true);
+		}
+
+		/// <summary>
+		/// Fills the area of a half of a line: its points, shifted to the line's depth with Area3D,
+		/// closed to the X axis (toXAxis) or to the Y axis. The area is filled with the line's
+		/// brush; its shadow, every edge of the area pushed back by half of Depth3D, with the
+		/// line's shadow brush.
+		/// </summary>
+		private void fillArea(ArrayList indexes, int lineIndex, bool toXAxis, bool shadow)
+		{
+			// Stacked3DArea draws the shadows of every half, empty ones too.
+			if (indexes.Count == 0)
+				return;
+
+			Line line = (Line)this.lines[lineIndex];
+
+			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float shift = 0;
+			if ((lineType & LineTypes.Area3D) > 0)
+				shift = ((lines.Count - 1 - lineIndex)*depth3D)/2;
+
+			PointF[] points = new PointF[indexes.Count + 2];
+			for (int i = 0; i < indexes.Count; i++)
+			{
+				points[i] = line.coords[(int)indexes[i]];
+				points[i].X += shift;
+				points[i].Y -= shift * speed;
+			}
+
+			// The area is closed along the axis from the last point back to the first one.
+			if (toXAxis)
+			{
+				points[indexes.Count] = new PointF(points[indexes.Count - 1].X, XAxis_StartCoord.Y - shift * speed);
+				points[indexes.Count + 1] = new PointF(points[0].X, XAxis_StartCoord.Y - shift * speed);
+			}
+			else
+			{
+				points[indexes.Count] = new PointF(YAxis_StartCoord.X + shift, points[indexes.Count - 1].Y);
+				points[indexes.Count + 1] = new PointF(YAxis_StartCoord.X + shift, points[0].Y);
+			}
+
+			System.Drawing.Brush brush = (shadow ? line.shadowBrush : line.brush).CreateGdiBrush(ChartRect);
+
+			if (shadow)
+			{
+				float depth = depth3D/2;
+				for (int i = 0; i < points.Length; i++)
+				{
+					PointF a = points[i];
+					PointF b = points[(i + 1) % points.Length];
+					g.FillPolygon(brush, new PointF[] {a, b, new PointF(b.X + depth, b.Y - depth * speed),
+						new PointF(a.X + depth, a.Y - depth * speed)});
+				}
+			}
+			else
+				g.FillPolygon(brush, points);
+
+			brush.Dispose();
+		}
+
+		/// <summary>
+		/// Draws a half of a 3D line when the chart is vertical: each segment pushed back by half
+		/// of Depth3D into a band filled with the line's brush and outlined with its pen.
+		/// </summary>
+		private void drawVertLine3DCharts(ArrayList indexes, int lineIndex)
+		{
+			Line line = (Line)this.lines[lineIndex];
+
+			System.Drawing.Brush brush = line.brush.CreateGdiBrush(ChartRect);
+			System.Drawing.Pen pen = line.pen.CreateGdiPen(ChartRect);
+
+			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float shift = 0;
+			if ((lineType & LineTypes.Area3D) > 0)
+				shift = ((lines.Count - 1 - lineIndex)*depth3D)/2;
+			float depth = depth3D/2;
+
+			for (int i = 0; i < indexes.Count - 1; i++)
+			{
+				PointF a = line.coords[(int)indexes[i]];
+				PointF b = line.coords[(int)indexes[i + 1]];
+				a = new PointF(a.X + shift, a.Y - shift * speed);
+				b = new PointF(b.X + shift, b.Y - shift * speed);
+
+				PointF[] band = new PointF[] {a, b, new PointF(b.X + depth, b.Y - depth * speed),
+					new PointF(a.X + depth, a.Y - depth * speed)};
+				g.FillPolygon(brush, band);
+				g.DrawPolygon(pen, band);
+			}
+
+			brush.Dispose();
+			pen.Dispose();
+		}
+
+		/// <summary>
+		/// Draws a half of a 3D line when the chart is horizontal; the band is the same as in the
+		/// vertical chart.
+		/// </summary>
+		private void drawHor3DLine(ArrayList indexes, int lineIndex)
+		{
+			drawVertLine3DCharts(indexes, lineIndex);
 		}
 
 		/// <summary>
@@ -792,33 +969,33 @@ namespace MindFusion.MasterChart
 
 			for (int i = 0; i < leftSides.Count; i++)
 			{
-				// With Basic3D every series gets its own axis slice at its depth; otherwise only
+				// With Area3D every series gets its own axis slice at its depth; otherwise only
 				// the first series draws the axis, and Stacked3DArea draws it once before the
 				// loop.
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawVert3DAxiss(true, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawVert3DAxiss(true, true, i);
 
 				if (((ArrayList)leftSides[i]).Count > 0)
 				{
-					if ((lineType & LineTypes.Basic3D) > 0)
+					if ((lineType & LineTypes.Area3D) > 0)
 						drawVertAreaShadow((ArrayList)leftSides[i], i);
 
-					if (((lineType & LineTypes.Plain) > 0) || ((lineType & LineTypes.Basic3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
+					if (((lineType & LineTypes.Area) > 0) || ((lineType & LineTypes.Area3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
 						drawVertArea((ArrayList)leftSides[i], i);
 
-					if ((lineType & LineTypes.Basic3Dline) > 0)
+					if ((lineType & LineTypes.Line3D) > 0)
 						drawVertLine3DCharts((ArrayList)leftSides[i], i);	
 
 					if ((lineType & LineTypes.Line) > 0)
 						drawVertLine((ArrayList)leftSides[i], i);
 
-					if ((lineType & LineTypes.Scatter) > 0 || (lineType & LineTypes.XScatter) > 0 || (lineType & LineTypes.YScatter) > 0)
+					if ((lineType & LineTypes.XYScatter) > 0 || (lineType & LineTypes.XScatter) > 0 || (lineType & LineTypes.YScatter) > 0)
 						drawVertScatter((ArrayList)leftSides[i], i);
 				}
 
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawVert3DAxiss(true, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawVert3DAxiss(true, false, i);
@@ -854,30 +1031,30 @@ namespace MindFusion.MasterChart
 
 			for (int i = 0; i < leftSides.Count; i++)
 			{
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawVert3DAxiss(false, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawVert3DAxiss(false, true, i);
 
 				if (((ArrayList)leftSides[i]).Count > 0)
 				{
-					if ((lineType & LineTypes.Basic3D) > 0)
+					if ((lineType & LineTypes.Area3D) > 0)
 						drawVertAreaShadow((ArrayList)leftSides[i], i);
 
-					if (((lineType & LineTypes.Plain) > 0) || ((lineType & LineTypes.Basic3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
+					if (((lineType & LineTypes.Area) > 0) || ((lineType & LineTypes.Area3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
 						drawVertArea((ArrayList)leftSides[i], i);
 
-					if ((lineType & LineTypes.Basic3Dline) > 0)
+					if ((lineType & LineTypes.Line3D) > 0)
 						drawVertLine3DCharts((ArrayList)leftSides[i], i);
 
 					if ((lineType & LineTypes.Line) > 0)
 						drawVertLine((ArrayList)leftSides[i], i);
 
-					if ((lineType & LineTypes.Scatter) > 0 || (lineType & LineTypes.XScatter) > 0 || (lineType & LineTypes.YScatter) > 0)
+					if ((lineType & LineTypes.XYScatter) > 0 || (lineType & LineTypes.XScatter) > 0 || (lineType & LineTypes.YScatter) > 0)
 						drawVertScatter((ArrayList)leftSides[i], i);
 				}			
 
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawVert3DAxiss(false, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawVert3DAxiss(false, false, i);
@@ -929,30 +1106,30 @@ namespace MindFusion.MasterChart
 
 			for (int i = 0; i < bottomSides.Count; i++)
 			{
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawHor3DAxiss(true, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawHor3DAxiss(true, true, i);
 
 				if (((ArrayList)bottomSides[i]).Count > 0)
 				{
-					if ((lineType & LineTypes.Basic3D) > 0)
+					if ((lineType & LineTypes.Area3D) > 0)
 						drawHorAreaShadow((ArrayList)bottomSides[i], i);
 
-					if (((lineType & LineTypes.Plain) > 0) || ((lineType & LineTypes.Basic3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
+					if (((lineType & LineTypes.Area) > 0) || ((lineType & LineTypes.Area3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
 						drawHorArea((ArrayList)bottomSides[i], i);
 
-					if ((lineType & LineTypes.Basic3Dline) > 0)
+					if ((lineType & LineTypes.Line3D) > 0)
 						drawHor3DLine((ArrayList)bottomSides[i], i);
 
 					if ((lineType & LineTypes.Line) > 0)
 						drawHorLine((ArrayList)bottomSides[i], i);
 			
-					if ((lineType & LineTypes.Scatter) > 0 || (lineType & LineTypes.XScatter) > 0 || (lineType & LineTypes.YScatter) > 0)
+					if ((lineType & LineTypes.XYScatter) > 0 || (lineType & LineTypes.XScatter) > 0 || (lineType & LineTypes.YScatter) > 0)
 						drawHorScatter((ArrayList)bottomSides[i], i);
 				}
 
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawHor3DAxiss(true, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawHor3DAxiss(true, false, i);
@@ -988,30 +1165,30 @@ namespace MindFusion.MasterChart
 
 			for (int i = 0; i < bottomSides.Count; i++)
 			{
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawHor3DAxiss(false, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawHor3DAxiss(false, true, i);
 
 				if (((ArrayList)bottomSides[i]).Count > 0)
 				{
-					if ((lineType & LineTypes.Basic3D) > 0)
+					if ((lineType & LineTypes.Area3D) > 0)
 						drawHorAreaShadow((ArrayList)bottomSides[i], i);
 
-					if (((lineType & LineTypes.Plain) > 0) || ((lineType & LineTypes.Basic3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
+					if (((lineType & LineTypes.Area) > 0) || ((lineType & LineTypes.Area3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
 						drawHorArea((ArrayList)bottomSides[i], i);
 
-					if ((lineType & LineTypes.Basic3Dline) > 0)
+					if ((lineType & LineTypes.Line3D) > 0)
 						drawHor3DLine((ArrayList)bottomSides[i], i);
 
 					if ((lineType & LineTypes.Line) > 0)
 						drawHorLine((ArrayList)bottomSides[i], i);
 
-					if ((lineType & LineTypes.Scatter)  > 0 || (lineType & LineTypes.YScatter) > 0 || (lineType & LineTypes.XScatter) > 0)
+					if ((lineType & LineTypes.XYScatter)  > 0 || (lineType & LineTypes.YScatter) > 0 || (lineType & LineTypes.XScatter) > 0)
 						drawHorScatter((ArrayList)bottomSides[i], i);
 				}
 
-				if ((lineType & LineTypes.Basic3D) > 0 && depth3D > 0)
+				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
 					drawHor3DAxiss(false, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
 					drawHor3DAxiss(false, false, i);
@@ -1183,15 +1360,87 @@ namespace MindFusion.MasterChart
 			}
 		}
 		
+		/// <summary>
+		/// Draws the depth of the X axis left of the Y axis (leftPart) or right of it, then the
+		/// grid lines on it.
+		/// </summary>
+		private void drawHorizontal3DAxes(bool leftPart, int index)
+		{
+			if (leftPart)
+				drawAxisSlab(new PointF(XAxis_StartCoord.X, XAxis_StartCoord.Y), new PointF(zeroCoord.X, XAxis_StartCoord.Y), index);
+			else
+				drawAxisSlab(new PointF(zeroCoord.X, XAxis_StartCoord.Y), new PointF(XAxis_StartCoord.X + xAxisLengthCalc, XAxis_StartCoord.Y), index);
+
+			drawHorizontalGridAxis(leftPart, index);
+		}
+
+		/// <summary>
+		/// Draws the depth of the Y axis below the X axis (bottomPart) or above it, then the grid
+		/// lines on it.
+		/// </summary>
+		private void drawVertical3DAxes(bool bottomPart, int index)
+		{
+			if (bottomPart)
+				drawAxisSlab(new PointF(YAxis_StartCoord.X, zeroCoord.Y), new PointF(YAxis_StartCoord.X, YAxis_StartCoord.Y + yAxisLengthCalc), index);
+			else
+				drawAxisSlab(new PointF(YAxis_StartCoord.X, YAxis_StartCoord.Y), new PointF(YAxis_StartCoord.X, zeroCoord.Y), index);
+
+			drawVerticalGridAxis(bottomPart, index);
+		}
+
+		/// <summary>
+		/// Draws the depth of the Y2 axis below the X axis (bottomPart) or above it, then the grid
+		/// lines on it.
+		/// </summary>
+		private void drawVertical3DAxes2(bool bottomPart, int index)
+		{
+			if (bottomPart)
+				drawAxisSlab(new PointF(Y2Axis_StartCoord.X, zeroCoord.Y), new PointF(Y2Axis_StartCoord.X, Y2Axis_StartCoord.Y + yAxisLengthCalc), index);
+			else
+				drawAxisSlab(new PointF(Y2Axis_StartCoord.X, Y2Axis_StartCoord.Y), new PointF(Y2Axis_StartCoord.X, zeroCoord.Y), index);
+
+			drawVerticalGridAxis2(bottomPart, index);
+		}
+
+		/// <summary>
+		/// Fills the axis piece from start to end pushed back by half of Depth3D, at the depth of
+		/// the line at index with Area3D, with the axis shadow brush and outlines it with the axis
+		/// pen.
+		/// </summary>
+		private void drawAxisSlab(PointF start, PointF end, int index)
+		{
+			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float depth = depth3D/2;
+
+			int position = 0;
+			if ((lineType & LineTypes.Area3D) > 0)
+				position = this.lines.Count - index - 1;
+
+			PointF[] slab = new PointF[] {
+				new PointF(start.X + position * depth, start.Y - position * depth * speed),
+				new PointF(end.X + position * depth, end.Y - position * depth * speed),
+				new PointF(end.X + (position + 1) * depth, end.Y - (position + 1) * depth * speed),
+				new PointF(start.X + (position + 1) * depth, start.Y - (position + 1) * depth * speed)};
+
+			System.Drawing.Brush brush = shadowBrush.CreateGdiBrush(ChartRect);
+			System.Drawing.Pen pen = axisPen.CreateGdiPen(ChartRect);
+
+			g.FillPolygon(brush, slab);
+			g.DrawPolygon(pen, slab);
+
+			brush.Dispose();
+			pen.Dispose();
+		}
+
 		private void drawHorizontalGridAxis(bool leftPart, int areaIndex)
 		{
 			float speed = (float)Math.Sin(45 * Math.PI/180);			
 
 			int position = 0;
 
-			if ((lineType & LineTypes.Basic3D) > 0)
+			if ((lineType & LineTypes.Area3D) > 0)
 			{
-				// With Basic3D the grid slice for a series is placed at its depth step, the last
+				// With Area3D the grid slice for a series is placed at its depth step, the last
 				// series at position 0.
 				position = this.lines.Count - areaIndex - 1;
 			}		
@@ -1221,7 +1470,7 @@ namespace MindFusion.MasterChart
 			// draw other grid-lines which might exist at a given interval:
 			float toDraw = depth3D/2;
 
-			if ((lineType & LineTypes.Basic3D) > 0) 
+			if ((lineType & LineTypes.Area3D) > 0) 
 				toDraw *= lines.Count;
 					
 			int i2 = 1;
@@ -1238,7 +1487,7 @@ namespace MindFusion.MasterChart
 					over = Math.Abs(((PointF)((AxisData)YAxis_AxisData[1]).Coordinate).Y - ((PointF)((AxisData)YAxis_AxisData[0]).Coordinate).Y);				
 				}
 			}
-			else if (gridType == GridType.ScaleDataPoint)
+			else if (gridType == GridType.Crossed)
 				over = this.gridWidth;
 			else
 				over = 0;
@@ -1282,7 +1531,7 @@ namespace MindFusion.MasterChart
 
 			int position = 0;
 
-			if ((lineType & LineTypes.Basic3D) > 0)
+			if ((lineType & LineTypes.Area3D) > 0)
 			{
 				position = this.lines.Count - areaIndex - 1;
 			}		
@@ -1312,7 +1561,7 @@ namespace MindFusion.MasterChart
 			// draw other grid-lines which might exist at a given interval:
 			float toDraw = depth3D/2;
 
-			if ((lineType & LineTypes.Basic3D) > 0) 
+			if ((lineType & LineTypes.Area3D) > 0) 
 				toDraw *= lines.Count;
 					
 			int i2 = 1;
@@ -1327,7 +1576,7 @@ namespace MindFusion.MasterChart
 					over = Math.Abs(((PointF)((AxisData)XAxis_AxisData[1]).Coordinate).X - ((PointF)((AxisData)XAxis_AxisData[0]).Coordinate).X);						
 				}
 			}
-			else if (gridType == GridType.ScaleDataPoint)
+			else if (gridType == GridType.Crossed)
 				over = this.gridWidth;
 			else
 				over = 0;
@@ -1371,7 +1620,7 @@ namespace MindFusion.MasterChart
 
 			int position = 0;
 
-			if ((lineType & LineTypes.Basic3D) > 0)
+			if ((lineType & LineTypes.Area3D) > 0)
 			{
 				position = this.lines.Count - areaIndex - 1;
 			}	
@@ -1401,7 +1650,7 @@ namespace MindFusion.MasterChart
 			// draw other grid-lines which might exist at a given interval:
 			float toDraw = depth3D/2;
 
-			if ((lineType & LineTypes.Basic3D) > 0) 
+			if ((lineType & LineTypes.Area3D) > 0) 
 				toDraw *= lines.Count;
 					
 			int i2 = 1;
@@ -1416,7 +1665,7 @@ namespace MindFusion.MasterChart
 					over = Math.Abs(((PointF)((AxisData)XAxis_AxisData[1]).Coordinate).X - ((PointF)((AxisData)XAxis_AxisData[0]).Coordinate).X);						
 				}
 			}
-			else if (gridType == GridType.ScaleDataPoint)
+			else if (gridType == GridType.Crossed)
 				over = this.gridWidth;
 			else
 				over = 0;
@@ -1461,12 +1710,12 @@ namespace MindFusion.MasterChart
 			PointF next;
 
 			// The back grid sits behind the deepest series: half the depth, times the series count
-			// for Basic3D.
+			// for Area3D.
 			float xCoordRatio =	depth3D/2;
 
 			float toMove = (float)Math.Sin(45 * Math.PI/180);			
 
-			if ((lineType & LineTypes.Basic3D) > 0) 
+			if ((lineType & LineTypes.Area3D) > 0) 
 				xCoordRatio *= lines.Count;		
 
 			System.Drawing.Pen pen = axisPen.CreateGdiPen();
@@ -1498,9 +1747,9 @@ namespace MindFusion.MasterChart
 				float speed = (float)Math.Sin(45 * Math.PI/180);
 
 				int how = 1;
-				// For Basic3D the chart background moves back by one depth step per series,
+				// For Area3D the chart background moves back by one depth step per series,
 				// counting summary values as series.
-				if ((lineType & LineTypes.Basic3D) > 0)
+				if ((lineType & LineTypes.Area3D) > 0)
 				{
 					if (horizontal)
 						how = xData.Count + summaryValuesHolder.Count;
@@ -1584,7 +1833,7 @@ namespace MindFusion.MasterChart
 				legends.Add(legend);
 			}
 
-			if ((lineType & LineTypes.Scatter) > 0 || (lineType & LineTypes.YScatter) > 0 || (lineType & LineTypes.XScatter) > 0)
+			if ((lineType & LineTypes.XYScatter) > 0 || (lineType & LineTypes.YScatter) > 0 || (lineType & LineTypes.XScatter) > 0)
 			    completeAndParseShapeData();
 
 			// X data:
@@ -2027,7 +2276,7 @@ namespace MindFusion.MasterChart
 		{
 			// 3D line types need a nonzero depth for the offsets below; 10 is used when none was
 			// set. Depth3D itself never triggers a redraw.
-			if (((lineType & LineTypes.Basic3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
+			if (((lineType & LineTypes.Area3D) > 0) || ((lineType & LineTypes.Stacked3DArea) > 0))
 			{
 				if (depth3D == 0)
 					depth3D = 10;

@@ -1,4 +1,5 @@
 using System;
+using System.Collections;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 
@@ -152,6 +153,182 @@ namespace MindFusion.MasterChart
 		}
 
 		/// <summary>
+		/// Makes one line for each series of a vertical chart, points sorted by X and the point
+		/// where the series crosses the Y axis inserted, so that both halves end on the axis.
+		/// </summary>
+		internal void prepareVertLines()
+		{
+			sortVertCoords();
+			int shapeIndex = 0;
+			for(int i=0; i<chart.Coordinates.Count; i++)
+			{
+				PointF[] coords = (PointF[])chart.Coordinates[i];
+				int insertIndex = coords.Length + 1;
+				bool containsZero = false;
+				PointF crossPoint = calculateYAxisCrossPoint(coords, ref insertIndex, ref containsZero);
+				chart.lines.Add(createLine(coords, crossPoint, insertIndex, containsZero, (ArrayList)chart.YData[i],
+					i, chart.MultiColored ? i : 0, chart.ChartPens, chart.ChartBrushes,
+					chart.MultiColoredShapes ? shapeIndex : i, chart.Shapes, chart.ShapeSizes, chart.ShapeBrushes, chart.ShapePens));
+				shapeIndex += coords.Length;
+			}
+		}
+
+		/// <summary>
+		/// Makes one line for each series of a horizontal chart, points sorted from the bottom up
+		/// and the point where the series crosses the X axis inserted.
+		/// </summary>
+		internal void prepareHorLines()
+		{
+			sortHorCoords();
+			int shapeIndex = 0;
+			for(int i=0; i<chart.Coordinates.Count; i++)
+			{
+				PointF[] coords = (PointF[])chart.Coordinates[i];
+				int insertIndex = coords.Length + 1;
+				bool containsZero = false;
+				PointF crossPoint = calculateXAxisCrossPoint(i, ref insertIndex, ref containsZero);
+				chart.lines.Add(createLine(coords, crossPoint, insertIndex, containsZero, (ArrayList)chart.XData[i],
+					i, chart.MultiColored ? i : 0, chart.ChartPens, chart.ChartBrushes,
+					chart.MultiColoredShapes ? shapeIndex : i, chart.Shapes, chart.ShapeSizes, chart.ShapeBrushes, chart.ShapePens));
+				shapeIndex += coords.Length;
+			}
+		}
+
+		/// <summary>
+		/// Adds one line for each Y2 series of a vertical chart after the main lines. The points
+		/// were sorted by prepareVertLines.
+		/// </summary>
+		internal void prepareVert2Lines()
+		{
+			int shapeIndex = 0;
+			for(int i=0; i<chart.Coordinates2.Count; i++)
+			{
+				PointF[] coords = (PointF[])chart.Coordinates2[i];
+				int insertIndex = coords.Length + 1;
+				bool containsZero = false;
+				PointF crossPoint = calculateYAxisCrossPoint(coords, ref insertIndex, ref containsZero);
+				chart.lines.Add(createLine(coords, crossPoint, insertIndex, containsZero, (ArrayList)chart.Y2Data[i],
+					i, chart.MultiColored ? i : 0, chart.Y2ChartPens, chart.Y2ChartBrushes,
+					chart.MultiColoredShapes ? shapeIndex : i, chart.Y2Shapes, chart.Y2ShapeSizes, chart.Y2ShapeBrushes, chart.Y2ShapePens));
+				shapeIndex += coords.Length;
+			}
+		}
+
+		/// <summary>
+		/// Adds one line for each Y2 series of a horizontal chart after the main lines. Coordinates2
+		/// follows the X series here, so a series may have no Y2 values; no crossing point is
+		/// inserted, as calculateXAxisCrossPoint reads the main coordinates only.
+		/// </summary>
+		internal void prepareHor2Lines()
+		{
+			int shapeIndex = 0;
+			for(int i=0; i<chart.Coordinates2.Count; i++)
+			{
+				PointF[] coords = (PointF[])chart.Coordinates2[i];
+				chart.lines.Add(createLine(coords, PointF.Empty, coords.Length + 1, false,
+					i < chart.Y2Data.Count ? (ArrayList)chart.Y2Data[i] : new ArrayList(),
+					i, chart.MultiColored ? i : 0, chart.Y2ChartPens, chart.Y2ChartBrushes,
+					chart.MultiColoredShapes ? shapeIndex : i, chart.Y2Shapes, chart.Y2ShapeSizes, chart.Y2ShapeBrushes, chart.Y2ShapePens));
+				shapeIndex += coords.Length;
+			}
+		}
+
+		/// <summary>
+		/// Adds one horizontal line across the plot for each summary of Y values, at its value,
+		/// with the point where it crosses the Y axis inserted. Each summary has two points, so
+		/// with MultiColoredShapes it takes two marker colors.
+		/// </summary>
+		internal void prepareVertSummaryVals()
+		{
+			for(int i=0; i<chart.summaryValuesHolder.Count; i++)
+			{
+				AxisData ad = (AxisData)chart.summaryValuesHolder[i];
+				PointF[] coords = new PointF[] {new PointF(chart.XAxis_StartCoord.X, ad.Coordinate.Y),
+					new PointF(chart.XAxis_StartCoord.X + chart.xAxisLengthCalc, ad.Coordinate.Y)};
+				int insertIndex = coords.Length + 1;
+				bool containsZero = false;
+				PointF crossPoint = calculateYAxisCrossPoint(coords, ref insertIndex, ref containsZero);
+				chart.lines.Add(createLine(coords, crossPoint, insertIndex, containsZero, new double[] {ad.Number},
+					i, i, chart.SummaryPens, chart.SummaryBrushes,
+					chart.MultiColoredShapes ? 2 * i : i, chart.SummaryShapes, chart.SummaryShapeSizes, chart.SummaryShapeBrushes, chart.SummaryShapePens));
+			}
+		}
+
+		/// <summary>
+		/// Adds one vertical line up across the plot for each summary of X values, at its value,
+		/// with the point where it crosses the X axis inserted as calculateXAxisCrossPoint does.
+		/// </summary>
+		internal void prepareHorSummaryVals()
+		{
+			for(int i=0; i<chart.summaryValuesHolder.Count; i++)
+			{
+				AxisData ad = (AxisData)chart.summaryValuesHolder[i];
+				PointF[] coords = new PointF[] {new PointF(ad.Coordinate.X, chart.YAxis_StartCoord.Y + chart.yAxisLengthCalc),
+					new PointF(ad.Coordinate.X, chart.YAxis_StartCoord.Y)};
+				int insertIndex = coords.Length + 1;
+				if(coords[0].Y > chart.XAxis_StartCoord.Y && coords[1].Y < chart.XAxis_StartCoord.Y)
+					insertIndex = 1;
+				bool containsZero = coords[0].Y == chart.XAxis_StartCoord.Y || coords[1].Y == chart.XAxis_StartCoord.Y;
+				chart.lines.Add(createLine(coords, new PointF(ad.Coordinate.X, chart.XAxis_StartCoord.Y), insertIndex, containsZero,
+					new double[] {ad.Number}, i, i, chart.SummaryPens, chart.SummaryBrushes,
+					chart.MultiColoredShapes ? 2 * i : i, chart.SummaryShapes, chart.SummaryShapeSizes, chart.SummaryShapeBrushes, chart.SummaryShapePens));
+			}
+		}
+
+		/// <summary>
+		/// Makes a line of the given points with crossPoint inserted at insertIndex when that lies
+		/// inside the array. Pen and brush are those at colorIndex, shape and size those at index
+		/// (Circle and 10 otherwise), marker brushes and pens those at shapeIndex, or one a point
+		/// from shapeIndex on with MultiColoredShapes; every list index wraps at its count. Sum
+		/// and maxNum are taken from the values.
+		/// </summary>
+		private Line createLine(PointF[] coords, PointF crossPoint, int insertIndex, bool containsZero, IList values,
+			int index, int colorIndex, PenList pens, BrushList brushes,
+			int shapeIndex, IList shapes, IList shapeSizes, BrushList shapeBrushes, PenList shapePens)
+		{
+			Line line = new Line();
+			line.InitalizeLine();
+			line.coords = coords;
+			if(insertIndex < coords.Length)
+			{
+				line.coords = new PointF[coords.Length + 1];
+				Array.Copy(coords, 0, line.coords, 0, insertIndex);
+				line.coords[insertIndex] = crossPoint;
+				Array.Copy(coords, insertIndex, line.coords, insertIndex + 1, coords.Length - insertIndex);
+			}
+			line.containsZero = containsZero;
+			line.pen = pens[colorIndex % pens.Count];
+			line.brush = brushes[colorIndex % brushes.Count];
+			line.shadowBrush = createShadowBrush(line.brush);
+
+			foreach(double value in values)
+			{
+				line.sum += value;
+				if(value > line.maxNum)
+					line.maxNum = value;
+			}
+
+			if(index < shapes.Count)
+				line.shape = (Shape)shapes[index];
+			if(index < shapeSizes.Count)
+				line.shapeSize = float.Parse(shapeSizes[index].ToString());
+
+			// Marker lists stay empty while the chart has no marker brushes or pens (those are
+			// made for scatter types). The inserted crossing point is no data point, so the points
+			// after it keep the colors of their values.
+			for(int j=0; j<line.coords.Length && shapeBrushes.Count > 0 && shapePens.Count > 0; j++)
+			{
+				int k = shapeIndex;
+				if(chart.MultiColoredShapes)
+					k += (line.coords.Length > coords.Length && j > insertIndex) ? j - 1 : j;
+				line.shapeBrushes.Add(shapeBrushes[k % shapeBrushes.Count]);
+				line.shapePens.Add(shapePens[k % shapePens.Count]);
+			}
+
+			return line;
+		}
+
+		/// <summary>
 		/// HatchBrush gives its foreground, LinearGradientBrush its first colour, PathGradientBrush
 		/// its centre colour and SolidBrush its colour; any other brush falls back to the axis pen
 		/// colour.
@@ -255,7 +432,7 @@ namespace MindFusion.MasterChart
 				chart.xGridCoords.Add(new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y + chart.yAxisLengthCalc));
 				chart.xGridCoords.Add(new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y));
 			}
-			else if(chart.GridType == GridType.All)
+			else if(chart.GridType == GridType.Crossed)
 			{
 				PointF startXpoint = new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y + chart.yAxisLengthCalc);
 				PointF endXpoint = new PointF(chart.XAxis_StartCoord.X, chart.YAxis_StartCoord.Y);
@@ -540,9 +717,9 @@ namespace MindFusion.MasterChart
 			float leftAdd = 0;
 			float biggestShapeSize = calculateBiggestShapeSize();
 			
-			// For area lines, the margins grow by however far any data point plus the marker
-			// extent reaches beyond the axis ends.
-			if((chart.LineType & Chart.LineType.AreaLine) > 0)
+			// For markers on the data points (XYScatter), the margins grow by however far any data
+			// point plus the marker extent reaches beyond the axis ends.
+			if((chart.LineType & LineTypes.XYScatter) > 0)
 			{
 				foreach(AxisData axd in chart.XAxisData)
 				{
@@ -568,10 +745,10 @@ namespace MindFusion.MasterChart
 				}
 			}
 
-			// Here only the part of half the marker size that does not fit between the axis
-			// crossing and the plot edge is added. For example, a marker extent of 12 with 4 px
-			// under the X axis adds 2.
-			if(((chart.LineType & Chart.LineType.SideBySide) > 0) || ((chart.LineType & Chart.LineType.Stacked) > 0))
+			// For markers on the axes (XScatter, YScatter), only the part of half the marker size
+			// that does not fit between the axis crossing and the plot edge is added. For example,
+			// a marker extent of 12 with 4 px under the X axis adds 2.
+			if(((chart.LineType & LineTypes.XScatter) > 0) || ((chart.LineType & LineTypes.YScatter) > 0))
 			{
 				float underXAxis = chart.XAxis_StartCoord.Y - chart.YAxis_StartCoord.Y;
 				if(biggestShapeSize / 2 - underXAxis > bottomAdd)
@@ -720,7 +897,7 @@ namespace MindFusion.MasterChart
 			// series, counting main, summary and Y2 series.
 			chart.depth3DSpace = chart.Depth3D / 2f;
 			bool lineCascaded = false;
-			if((chart.LineType & Chart.LineType.Cascaded) > 0)
+			if((chart.LineType & LineTypes.Area3D) > 0)
 			{
 				lineCascaded = true;
 			}

@@ -352,7 +352,7 @@ namespace MindFusion.MasterChart
 				// label 10 right and about 7.07 up.
 				depth = chart.Depth3D / 2;
 
-				if ((chart.LineType & LineType.layered) > 0)
+				if ((chart.LineType & LineTypes.Area3D) > 0)
 				{
 					// Layered lines stack one layer per summary value plus one, so the shift grows
 					// with the number of layers. With 2 summary values and a depth of 20, the

@@ -841,19 +841,19 @@ namespace MindFusion.MasterChart
 		public override void DrawChart()
 		{
 			// The two checks below rewrite a Pout flag set without any base pie or doughnut flag.
-			// A lone Pie3DPout becomes Pie2DPout | Pie3DPout, and a lone Doughnut3DPout becomes
-			// Pie2DPout | Doughnut3DPout. Without this, drawPies would match none of its branches
+			// A lone Pie3DPout becomes Pie2D | Pie3DPout, and a lone Doughnut3DPout becomes
+			// Pie2D | Doughnut3DPout. Without this, drawPies would match none of its branches
 			// and draw nothing.
 			bool isCreated = false;
 			//explode exception
 			if ((pieType & PieTypes.Pie3DPout) > 0 && (pieType & PieTypes.Pie2D) == 0 && (pieType & PieTypes.Pie3D) == 0 && (pieType & PieTypes.Doughnut2D) == 0 && (pieType & PieTypes.Doughnut3D) == 0)
 			{
-				pieType = (PieTypes.Pie2DPout | PieTypes.Pie3DPout);
+				pieType = (PieTypes.Pie2D | PieTypes.Pie3DPout);
 			}
 
 			if ((pieType & PieTypes.Doughnut3DPout) > 0 && (pieType & PieTypes.Pie2D) == 0 && (pieType & PieTypes.Pie3D) == 0 && (pieType & PieTypes.Doughnut2D) == 0 && (pieType & PieTypes.Doughnut3D) == 0)
 			{
-				pieType = (PieTypes.Pie2DPout | PieTypes.Doughnut3DPout);
+				pieType = (PieTypes.Pie2D | PieTypes.Doughnut3DPout);
 			}
 
 			InitializePieData();
@@ -934,6 +934,16 @@ namespace MindFusion.MasterChart
 
 		#endregion
 		#region Member methods and properties
+		/// <summary>
+		/// Clears what a draw builds: the pies, the legends and the size.
+		/// </summary>
+		private void InitializePieData()
+		{
+			pies = new ArrayList(1);
+			legends = new ArrayList(1);
+			size = SizeF.Empty;
+		}
+
 		private void validateNumericalData()
 		{
 			ArrayList values;
@@ -1506,7 +1516,7 @@ namespace MindFusion.MasterChart
 
 				// In 3D the ellipse height is shrunk by the tension percent. With radius 100 and
 				// tension 30 the height is 140 instead of 200.
-				if (((int)pieType & Convert.ToInt32( PieTypes.Pie3D)) > 0)
+				if (((int)pieType & System.Convert.ToInt32( PieTypes.Pie3D)) > 0)
 				{
 					radiusRatio = radiusRatio * ((100 - tempPie.Pie3DTension)/(float)100);
 				}
@@ -1628,7 +1638,7 @@ namespace MindFusion.MasterChart
 				
 				radiusRatio	= tempPie.PieRadius;
 
-				if (((int)pieType & Convert.ToInt32( PieTypes.Doughnut3D)) > 0)
+				if (((int)pieType & System.Convert.ToInt32( PieTypes.Doughnut3D)) > 0)
 				{
 					addedParameter = ((100 - tempPie.Pie3DTension)/(float)100);
 				}
@@ -1757,7 +1767,7 @@ namespace MindFusion.MasterChart
 				draw3DPiePart();
 			}
 
-			if (((int)pieType & (int)PieTypes.Pie3D)>0 || ((int)pieType & (int)PieTypes.Pie2DPout)>0)
+			if (((int)pieType & (int)PieTypes.Pie3D)>0 || ((int)pieType & (int)PieTypes.Pie2D)>0)
 			{
 				drawPieCenters();
 			}
@@ -1767,6 +1777,85 @@ namespace MindFusion.MasterChart
 				drawDoughnutCenters();				
 			}
 
+		}
+
+		//draw the cut faces that the pieces out of a 3d pie show
+		private void draw3DPiePiecesOut()
+		{
+			draw3DPiecesOut(0);
+		}
+
+		//draw the cut faces that the pieces out of a 3d doughnut show, from the hole to the rim
+		private void draw3DDoughnutPiecesOut()
+		{
+			draw3DPiecesOut(0.5f);
+		}
+
+		// holePart is the part of the radius that the hole takes
+		private void draw3DPiecesOut(float holePart)
+		{
+			for (int pieCount = 0; pieCount < pies.Count; pieCount++)
+			{
+				Pie tempPie = (Pie)pies[pieCount];
+				int count = tempPie.PiePieces.Count;
+				PiePiece tempPiePiece;
+
+				// The gap beside a piece out shows the cut faces of the piece and of its
+				// neighbours. The walls and tops drawn later cover the ones turned away.
+				for (int pieceCount = 0; pieceCount < count; pieceCount++)
+				{
+					tempPiePiece = (PiePiece)tempPie.PiePieces[pieceCount];
+					tempPiePiece.shadowOutDrawn = tempPiePiece.PieceOut ||
+						((PiePiece)tempPie.PiePieces[(pieceCount + count - 1) % count]).PieceOut ||
+						((PiePiece)tempPie.PiePieces[(pieceCount + 1) % count]).PieceOut;
+					tempPie.PiePieces[pieceCount] = tempPiePiece;
+				}
+
+				RectangleF CParent = new RectangleF(tempPie.PieLeftCorner, new SizeF(tempPie.PieRadius * 2,
+					tempPie.PieRadius * 2 * ((100 - tempPie.Pie3DTension) / (float)100)));
+				RectangleF hole = CParent;
+				hole.Inflate(-CParent.Width * (1 - holePart) / 2, -CParent.Height * (1 - holePart) / 2);
+
+				double piecesStartAngle = 0;
+				for (int pieceCount = 0; pieceCount < count; pieceCount++)
+				{
+					tempPiePiece = (PiePiece)tempPie.PiePieces[pieceCount];
+
+					if (tempPiePiece.shadowOutDrawn)
+					{
+						RectangleF outline = new RectangleF(CParent.Location,
+							new SizeF(CParent.Width, CParent.Height + tempPie.Pie3DThickness));
+						System.Drawing.Brush bBrush = tempPiePiece.PieceBrush.CreateGdiBrush(outline);
+						System.Drawing.Brush blackBrush = new System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(100, System.Drawing.Color.Black));
+						System.Drawing.Pen bAxisPen = axisPen.CreateGdiPen();
+
+						GraphicsState gs = g.Save();
+						g.TranslateTransform(tempPiePiece.pieceX, tempPiePiece.pieceY);
+
+						// one face where the piece starts and one where it ends
+						for (int side = 0; side < 2; side++)
+						{
+							double angle = piecesStartAngle + side * tempPiePiece.Angle;
+							PointF inner = PieChartMeasurer.pointOnEllipse(hole, angle);
+							PointF outer = PieChartMeasurer.pointOnEllipse(CParent, angle);
+							PointF[] face = new PointF[] { inner, outer,
+								new PointF(outer.X, outer.Y + tempPie.Pie3DThickness),
+								new PointF(inner.X, inner.Y + tempPie.Pie3DThickness) };
+
+							g.FillPolygon(bBrush, face);
+							g.FillPolygon(blackBrush, face);
+							g.DrawPolygon(bAxisPen, face);
+						}
+						g.Restore(gs);
+
+						blackBrush.Dispose();
+						bBrush.Dispose();
+						bAxisPen.Dispose();
+					}
+
+					piecesStartAngle = piecesStartAngle + tempPiePiece.Angle;
+				}
+			}
 		}
 
 		//draw a 3d pie
@@ -2129,6 +2218,29 @@ namespace MindFusion.MasterChart
 			public int PieceOutPercent;
 			
 			public PieceOut  PieceOut;
+
+			/// <summary>
+			/// Creates the lists of the pie and sets the default settings.
+			/// </summary>
+			internal void initializePie()
+			{
+				PiePiecePointer = PiecePointer.Never;
+				PieInnerLabels = new ArrayList(1);
+				PieOuterLabels = new ArrayList(1);
+				PieInnerLabelType = LabelType.Empty;
+				PieOuterLabelType = LabelType.Empty;
+				PieInnerLabelPosition = 50;
+				Pie3DThickness = 20;
+				Pie3DTension = 30;
+				PiePieces = new ArrayList(1);
+				PieSegmentPercents = new ArrayList(1);
+				PieData = new ArrayList(1);
+				PieDivisionLabel = "";
+				PieDivisionCoef = Double.NaN;
+				PieceOutIndex = -1;
+				PieceOutPercent = 20;
+				PieceOut = MindFusion.MasterChart.PieceOut.None;
+			}
 		}
 
 
@@ -2170,6 +2282,15 @@ namespace MindFusion.MasterChart
 
             public bool shadowOutDrawn;
             public Brush PieceBrush;
+
+			/// <summary>
+			/// Sets the empty labels of the piece.
+			/// </summary>
+			internal void InitializePiePiece()
+			{
+				OuterLabel = "";
+				InnerLabel = "";
+			}
         }
     }
 }

@@ -28,6 +28,14 @@ namespace MindFusion.MasterChart
       /// <summary>
       /// In a group of pies every pie has its own different ellipse.
       /// </summary>
-    ProportionalGroup = 32
+    ProportionalGroup = 32,
+      /// <summary>
+      /// 3D pies with pieces out.
+      /// </summary>
+    Pie3DPout = 64,
+      /// <summary>
+      /// 3D doughnuts with pieces out.
+      /// </summary>
+    Doughnut3DPout = 128
   }
 }

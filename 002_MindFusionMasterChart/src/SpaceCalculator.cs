@@ -444,7 +444,7 @@ namespace MindFusion.MasterChart
 				rightSpace = chart.XDataSize.Width / 2;
 
 			// Under the axis
-			if ( chart.XAxisSettings.LabelPosition == AxisLabelPosition.Negative )
+			if ( chart.XAxisSettings.LabelPosition == AxisLabelPosition.Begin )
 			{
 				// Captions below the axis stick out to the left and upward past the short Y axis;
 				// the bottom takes the X value height.
@@ -924,7 +924,7 @@ namespace MindFusion.MasterChart
 			float space = 0;
 
 			// Under the axis
-			if ( chart.YAxisSettings.LabelPosition == AxisLabelPosition.Negative )
+			if ( chart.YAxisSettings.LabelPosition == AxisLabelPosition.Begin )
 			{
 				// Caption above the Y axis: it needs top space, and the widest Y text needs space
 				// on the left.
@@ -1280,7 +1280,7 @@ namespace MindFusion.MasterChart
 			float space = 0;
 
 			// Under the axis
-			if ( chart.Y2AxisSettings.LabelPosition == AxisLabelPosition.Negative )
+			if ( chart.Y2AxisSettings.LabelPosition == AxisLabelPosition.Begin )
 			{
 				// The Y2 axis is handled the same way for every data sign; its labels always go on
 				// the right.
@@ -1371,6 +1371,70 @@ namespace MindFusion.MasterChart
 		}
 
 		/// <summary>
+		/// Recalculates the size and the axis start points of a cleared chart from the axis
+		/// lengths and ticks of the last draw. Only auto-scale labels and the emptied captions
+		/// are measured; the axes and their ticks move to the new start points.
+		/// </summary>
+		private void calculateChartSize()
+		{
+			float leftSpace = 0;
+			float topSpace = 0;
+			float rightSpace = 0;
+			float bottomSpace = 0;
+
+			chart.XDataSize = SizeF.Empty;
+			chart.YDataSize = SizeF.Empty;
+			chart.Y2DataSize = SizeF.Empty;
+			if ( chart.XAxisSettings.AxisLabelType == AxisLabelType.AutoScale )
+				calculateDataSize( AxisType.XAxis );
+			if ( chart.YAxisSettings.AxisLabelType == AxisLabelType.AutoScale )
+				calculateDataSize( AxisType.YAxis );
+			if ( chart.Y2AxisSettings.AxisLabelType == AxisLabelType.AutoScale )
+				calculateDataSize( AxisType.Y2Axis );
+			chart.xExplLabelsSize = chart.chartMeasurer.CalculateAxisLabelAndDivisionTextsSpace( AxisType.XAxis );
+			chart.yExplLabelsSize = chart.chartMeasurer.CalculateAxisLabelAndDivisionTextsSpace( AxisType.YAxis );
+			chart.y2ExplLabelsSize = chart.chartMeasurer.CalculateAxisLabelAndDivisionTextsSpace( AxisType.Y2Axis );
+
+			calculateChartLabelsSpacee( ref leftSpace, ref topSpace,
+				ref rightSpace, ref bottomSpace );
+
+			// The top left corner of the plot goes where addLabelsAndAxesSize puts it, after the
+			// border, the title and the label space.
+			float top = chart.TopLeftPosition.Y + 10 + topSpace;
+			if ( chart.titleAndSubtitleSize.Height > 0 )
+				top += chart.titleAndSubtitleSize.Height;
+			PointF move = new PointF( chart.TopLeftPosition.X + 10 + leftSpace - chart.XAxis_StartCoord.X,
+				top - chart.YAxis_StartCoord.Y );
+
+			chart.XAxis_StartCoord.X += move.X;
+			chart.XAxis_StartCoord.Y += move.Y;
+			chart.YAxis_StartCoord.X += move.X;
+			chart.YAxis_StartCoord.Y += move.Y;
+			chart.Y2Axis_StartCoord.X += move.X;
+			chart.Y2Axis_StartCoord.Y += move.Y;
+			chart.zeroCoord.X += move.X;
+			chart.zeroCoord.Y += move.Y;
+			foreach ( System.Collections.ArrayList axisData in new System.Collections.ArrayList[] { chart.XAxis_AxisData,
+				chart.YAxis_AxisData, chart.Y2Axis_AxisData } )
+			{
+				for ( int i = 0; i < axisData.Count; i++ )
+				{
+					AxisData data = (AxisData)axisData[i];
+					data.Coordinate.X += move.X;
+					data.Coordinate.Y += move.Y;
+					axisData[i] = data;
+				}
+			}
+
+			chart.size.Width = 20 + leftSpace + rightSpace + chart.xAxisLengthCalc;
+			chart.size.Height = 20 + topSpace + bottomSpace + chart.yAxisLengthCalc;
+			if ( chart.titleAndSubtitleSize.Height > 0 )
+				chart.size.Height += chart.titleAndSubtitleSize.Height + 5;
+			if ( chart.size.Width < chart.titleAndSubtitleSize.Width + 20 )
+				chart.size.Width = chart.titleAndSubtitleSize.Width + 20;
+		}
+
+		/// <summary>
 		/// Used when CLEAR is pressed.
 		/// </summary>
 		protected virtual void clearChartSpecificData(){}
@@ -1392,18 +1456,18 @@ namespace MindFusion.MasterChart
 			chart.ChartGraphics = g;
 			
 			// Clear the axis labels
-			if ( chart.XAxisSettings.AxisLabelType != AxisLabelType.OriginalText )
+			if ( chart.XAxisSettings.AxisLabelType != AxisLabelType.AutoScale )
 				chart.XAxisSettings.AxisLabelType = AxisLabelType.Empty;
-			// Captions are emptied in any case; a label type of OriginalText is kept.
+			// Captions are emptied in any case; a label type of AutoScale is kept.
 			chart.XAxisSettings.AxisLabel = "";
 			chart.XAxisSettings.DivisionLabel = "";
 
-			if ( chart.YAxisSettings.AxisLabelType != AxisLabelType.OriginalText )
+			if ( chart.YAxisSettings.AxisLabelType != AxisLabelType.AutoScale )
 				chart.YAxisSettings.AxisLabelType = AxisLabelType.Empty;
 			chart.YAxisSettings.AxisLabel = "";
 			chart.YAxisSettings.DivisionLabel = "";
 
-			if ( chart.Y2AxisSettings.AxisLabelType != AxisLabelType.OriginalText )
+			if ( chart.Y2AxisSettings.AxisLabelType != AxisLabelType.AutoScale )
 				chart.Y2AxisSettings.AxisLabelType = AxisLabelType.Empty;
 			chart.Y2AxisSettings.AxisLabel = "";
 			chart.Y2AxisSettings.DivisionLabel = "";

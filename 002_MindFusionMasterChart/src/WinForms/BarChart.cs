@@ -78,23 +78,11 @@ namespace MindFusion.MasterChart.WinForms
 		DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public IList ClusterLabels
 		{
-			// The inner ClusterLabels holds a list of lists, and this control exposes only the
-			// first inner list. When it is empty, a new ArrayList is added, so even a plain read
-			// mutates the inner chart. After the first read, Count is always at least one.
-			get 
-			{
-				if (chart.ClusterLabels.Count > 0)
-					return (ArrayList) (chart.ClusterLabels[0]);
-				else
-				{
-					chart.ClusterLabels.Add(new ArrayList(3));
-					return (ArrayList) (chart.ClusterLabels[0]);
-				}
-			}
+			// The inner ClusterLabels is a flat list, one label per cluster.
+			get { return chart.ClusterLabels; }
 
 			// Unlike most setters, this one has no equality check, so assigning the same list
-			// still rebuilds and repaints the chart. The value replaces the outer collection, so
-			// the getter's cast expects its first element to be an ArrayList.
+			// still rebuilds and repaints the chart.
 			set
 			{ 
 				chart.ClusterLabels = value;
@@ -562,9 +550,8 @@ namespace MindFusion.MasterChart.WinForms
 		DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public IList LegendLabels
 		{
-			// Same lazy pattern as ClusterLabels: a read on an empty outer list inserts an
-			// ArrayList, so reading has a side effect on the inner chart. The getter returns only
-			// the first inner list.
+			// A read on an empty outer list inserts an ArrayList, so reading has a side effect
+			// on the inner chart. The getter returns only the first inner list.
 			get 
 			{
 				if (chart.LegendLabels.Count > 0)

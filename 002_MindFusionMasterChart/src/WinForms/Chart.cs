@@ -7,6 +7,8 @@ namespace MindFusion.MasterChart.WinForms
 	using System.Drawing;
 	using System.Drawing.Imaging;
 	using System.ComponentModel;
+	using Brush = MindFusion.MasterChart.Brush;
+	using SolidBrush = MindFusion.MasterChart.SolidBrush;
 
 	public abstract class Chart : System.Windows.Forms.Control
 	{
@@ -1241,6 +1243,17 @@ namespace MindFusion.MasterChart.WinForms
 			updateChart();
 			if (this.ResizeType == ResizeType.Scrollable)
 				resetScrollBars();
+			this.Invalidate();
+		}
+
+		/// <summary>
+		/// Removes the chart's data and shows the bare chart.
+		/// </summary>
+		public void ClearData()
+		{
+			// renderClearData draws into the chart image that updateChart makes.
+			updateChart();
+			renderClearData();
 			this.Invalidate();
 		}
 

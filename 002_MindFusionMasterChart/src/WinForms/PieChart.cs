@@ -587,8 +587,8 @@ namespace MindFusion.MasterChart.WinForms
         {
           if(chart.Pie3DTensions.Count == 0)
           {
-            // With an empty list, the getter stores and returns 25.
-            chart.Pie3DTensions.Add(25);
+            // With an empty list, the getter stores and returns 30.
+            chart.Pie3DTensions.Add(30);
           }
           return (int)chart.Pie3DTensions[0];
         }
@@ -855,17 +855,17 @@ namespace MindFusion.MasterChart.WinForms
         // Assigning through the properties relayouts and repaints once per bound field.
         if(dataField != null && dataField != "")
         {        
-          Data = arrayListFromData(dataField);
+          Data = arrayListArrayFromData(dataField);
         }
 
         if(outerLabelsField != null && outerLabelsField != "")
         {
-          OuterLabels = arrayListFromData(outerLabelsField);
+          OuterLabels = arrayListArrayFromData(outerLabelsField);
         }
 
         if(innerLabelsField != null && innerLabelsField != "")
         {        
-          InnerLabels = arrayListFromData(innerLabelsField);
+          InnerLabels = arrayListArrayFromData(innerLabelsField);
         }
       }
 
@@ -887,7 +887,7 @@ namespace MindFusion.MasterChart.WinForms
           // Binding happens right away, not only on the next dataBind.
           if(dataField != null && dataField != "")
           {        
-            Data = arrayListFromData(dataField);
+            Data = arrayListArrayFromData(dataField);
           }
         }
         get
@@ -912,7 +912,7 @@ namespace MindFusion.MasterChart.WinForms
 
           if(outerLabelsField != null && outerLabelsField != "")
           {        
-            OuterLabels = arrayListFromData(outerLabelsField);
+            OuterLabels = arrayListArrayFromData(outerLabelsField);
           }
         }
         get
@@ -937,7 +937,7 @@ namespace MindFusion.MasterChart.WinForms
 
           if(innerLabelsField != null && innerLabelsField != "")
           {        
-            InnerLabels = arrayListFromData(innerLabelsField);
+            InnerLabels = arrayListArrayFromData(innerLabelsField);
           }
         }
         get

@@ -1,0 +1,277 @@
+using System;
+using System.Drawing;
+using System.Globalization;
+using System.Threading;
+using Xunit;
+
+namespace MindFusion.MasterChart.Tests
+{
+	public class LineChartTests
+	{
+		static readonly Color PenColor = Color.FromArgb(0, 160, 0);
+		static readonly Color BrushColor = Color.FromArgb(60, 120, 250);
+		static readonly Color ShapeColor = Color.FromArgb(250, 160, 20);
+		static readonly float Sin45 = (float)Math.Sin(Math.PI / 4);
+
+		static Bitmap Draw(Chart chart)
+		{
+			Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+			Bitmap bmp = new Bitmap(900, 700);
+			using (Graphics g = Graphics.FromImage(bmp))
+			{
+				g.Clear(Color.White);
+				chart.ChartGraphics = g;
+				chart.DrawChart();
+				chart.ChartGraphics = null;
+			}
+			return bmp;
+		}
+
+		// One series of values against categories; a horizontal chart takes its values on X.
+		static LineChart NewChart(LineTypes type, bool horizontal, double[] values, double[] categories)
+		{
+			LineChart chart = new LineChart(type);
+			chart.Horizontal = horizontal;
+			chart.XData = new double[][] { horizontal ? values : categories };
+			chart.YData = new double[][] { horizontal ? categories : values };
+			chart.ChartPens.Add(new Pen(PenColor));
+			chart.ChartBrushes.Add(new SolidBrush(BrushColor));
+			chart.ShapeBrushes.Add(new SolidBrush(ShapeColor));
+			chart.ShapePens.Add(new Pen(Color.Black));
+			return chart;
+		}
+
+		static Color At(Bitmap bmp, float x, float y)
+		{
+			return Color.FromArgb(bmp.GetPixel((int)Math.Round(x), (int)Math.Round(y)).ToArgb());
+		}
+
+		static bool Near(Bitmap bmp, Color color, float x, float y)
+		{
+			for (int dx = -1; dx <= 1; dx++)
+				for (int dy = -1; dy <= 1; dy++)
+					if (At(bmp, x + dx, y + dy).ToArgb() == color.ToArgb())
+						return true;
+			return false;
+		}
+
+		static Line LineAt(LineChart chart, int index)
+		{
+			return (Line)chart.lines[index];
+		}
+
+		[Theory]
+		[InlineData(LineTypes.Line, false)]
+		[InlineData(LineTypes.Line, true)]
+		[InlineData(LineTypes.Line3D, false)]
+		[InlineData(LineTypes.Line3D, true)]
+		[InlineData(LineTypes.Area, false)]
+		[InlineData(LineTypes.Area, true)]
+		[InlineData(LineTypes.Area3D, false)]
+		[InlineData(LineTypes.Area3D, true)]
+		[InlineData(LineTypes.Stacked3DArea, false)]
+		[InlineData(LineTypes.Stacked3DArea, true)]
+		[InlineData(LineTypes.XYScatter, false)]
+		[InlineData(LineTypes.XYScatter, true)]
+		[InlineData(LineTypes.XScatter, false)]
+		[InlineData(LineTypes.XScatter, true)]
+		[InlineData(LineTypes.YScatter, false)]
+		[InlineData(LineTypes.YScatter, true)]
+		public void EachLineTypeDrawsTheSeriesAtItsData(LineTypes type, bool horizontal)
+		{
+			LineChart chart = NewChart(type, horizontal, new double[] { 10, 40, 20, 30 }, new double[] { 1, 2, 3, 4 });
+			chart.Depth3D = 20;
+			Bitmap bmp = Draw(chart);
+
+			Line line = LineAt(chart, 0);
+			Assert.Equal(4, line.coords.Length);
+			// Towards the axis the area is closed to: down to the X axis, or left to the Y axis.
+			float inX = horizontal ? -4 : 0, inY = horizontal ? 0 : 4;
+			for (int j = 0; j < line.coords.Length; j++)
+			{
+				PointF p = line.coords[j];
+				switch (type)
+				{
+					case LineTypes.Line:
+						Assert.True(Near(bmp, PenColor, p.X, p.Y));
+						break;
+					case LineTypes.Line3D:
+						// The band's back edge runs half of Depth3D deeper.
+						Assert.True(Near(bmp, PenColor, p.X, p.Y));
+						Assert.True(Near(bmp, PenColor, p.X + 10, p.Y - 10 * Sin45));
+						break;
+					case LineTypes.XYScatter:
+						Assert.Equal(ShapeColor, At(bmp, p.X, p.Y));
+						break;
+					case LineTypes.XScatter:
+						Assert.Equal(ShapeColor, At(bmp, p.X, chart.XAxis_StartCoord.Y - 3));
+						break;
+					case LineTypes.YScatter:
+						Assert.Equal(ShapeColor, At(bmp, chart.YAxis_StartCoord.X + 3, p.Y));
+						break;
+					default:
+						if (j == 0 || j == 3)
+							break;
+						Assert.Equal(BrushColor, At(bmp, p.X + inX, p.Y + inY));
+						Assert.NotEqual(BrushColor, At(bmp, p.X - inX, p.Y - inY));
+						// Filled up to the axis.
+						if (horizontal)
+							Assert.Equal(BrushColor, At(bmp, chart.YAxis_StartCoord.X + 3, p.Y));
+						else
+							Assert.Equal(BrushColor, At(bmp, p.X, chart.XAxis_StartCoord.Y - 3));
+						break;
+				}
+			}
+		}
+
+		[Fact]
+		public void Area3DPutsEachSeriesAtItsOwnDepth()
+		{
+			Color back = Color.FromArgb(200, 100, 30), front = Color.FromArgb(30, 90, 200);
+			LineChart chart = new LineChart(LineTypes.Area3D);
+			chart.XData = new double[][] { new double[] { 1, 2, 3, 4 }, new double[] { 1, 2, 3, 4 } };
+			chart.YData = new double[][] { new double[] { 40, 40, 40, 40 }, new double[] { 10, 10, 10, 10 } };
+			chart.MultiColored = true;
+			chart.ChartPens.Add(new Pen(back));
+			chart.ChartPens.Add(new Pen(front));
+			chart.ChartBrushes.Add(new SolidBrush(back));
+			chart.ChartBrushes.Add(new SolidBrush(front));
+			chart.Depth3D = 20;
+			chart.AxisShadowBrush = new SolidBrush(Color.FromArgb(255, 215, 0));
+			Bitmap bmp = Draw(chart);
+
+			// The back series is shifted one slot of Depth3D/2 = 10 deeper, its top face is its
+			// shadow colour (each channel 50 darker); the front series stays where its data is.
+			PointF b = LineAt(chart, 0).coords[1], f = LineAt(chart, 1).coords[1];
+			float up = 10 * Sin45;
+			Assert.Equal(back, At(bmp, b.X + 10, b.Y - up + 3));
+			Assert.Equal(Color.FromArgb(150, 50, 0), At(bmp, b.X + 10, b.Y - up - 3));
+			Assert.Equal(front, At(bmp, f.X, f.Y + 3));
+			Assert.NotEqual(front, At(bmp, f.X, f.Y - 3));
+
+			// The Y axis has a depth slab in the axis shadow brush behind each series.
+			float middle = (chart.YAxis_StartCoord.Y + chart.XAxis_StartCoord.Y) / 2;
+			Assert.Equal(Color.FromArgb(255, 215, 0), At(bmp, chart.YAxis_StartCoord.X + 5, middle - 5));
+			Assert.Equal(Color.FromArgb(255, 215, 0), At(bmp, chart.YAxis_StartCoord.X + 15, middle - 12));
+		}
+
+		// Probes at (16, 16), (16, -16) and (24, 0) from the centre of a marker of size 40.
+		[Theory]
+		[InlineData(Shape.Circle, false, false, false)]
+		[InlineData(Shape.Square, true, true, false)]
+		[InlineData(Shape.Rhombus, false, false, true)]
+		[InlineData(Shape.Triangle, true, false, false)]
+		public void ScatterMarkersHaveTheirShape(Shape shape, bool lowerRight, bool upperRight, bool right)
+		{
+			LineChart chart = NewChart(LineTypes.XYScatter, false, new double[] { 10, 40, 20 }, new double[] { 1, 2, 3 });
+			chart.Shapes = new Shape[] { shape };
+			chart.ShapeSizes = new float[] { 40 };
+			Bitmap bmp = Draw(chart);
+
+			PointF c = LineAt(chart, 0).coords[1];
+			Assert.Equal(ShapeColor, At(bmp, c.X, c.Y));
+			Assert.Equal(lowerRight, At(bmp, c.X + 16, c.Y + 16) == ShapeColor);
+			Assert.Equal(upperRight, At(bmp, c.X + 16, c.Y - 16) == ShapeColor);
+			Assert.Equal(right, At(bmp, c.X + 24, c.Y) == ShapeColor);
+		}
+
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void Y2SeriesAndSummaryLinesAreDrawn(bool horizontal)
+		{
+			Color y2 = Color.FromArgb(170, 30, 170), summary = Color.FromArgb(120, 80, 40);
+			LineChart chart = NewChart(LineTypes.Line, horizontal, new double[] { 10, 40, 20, 30 }, new double[] { 1, 2, 3, 4 });
+			chart.Y2Data = new double[][] { new double[] { 5, 1, 4, 2 } };
+			chart.Y2ChartPens.Add(new Pen(y2));
+			chart.Y2ChartBrushes.Add(new SolidBrush(y2));
+			chart.SummarizeXData = horizontal;
+			chart.SummaryValues = new Summary[] { Summary.Min };
+			chart.SummaryPens.Add(new Pen(summary));
+			chart.SummaryBrushes.Add(new SolidBrush(summary));
+			Bitmap bmp = Draw(chart);
+
+			Assert.Equal(3, chart.lines.Count);
+			foreach (PointF p in LineAt(chart, 1).coords)
+				Assert.True(Near(bmp, y2, p.X, p.Y));
+
+			// The summary runs across the plot through the smallest value.
+			PointF min = LineAt(chart, 0).coords[0];
+			PointF[] sum = LineAt(chart, 2).coords;
+			PointF a = LineAt(chart, 0).coords[0], b = LineAt(chart, 0).coords[1];
+			if (horizontal)
+			{
+				Assert.Equal(min.X, sum[0].X, 1);
+				Assert.True(Near(bmp, summary, min.X, (a.Y + b.Y) / 2));
+			}
+			else
+			{
+				Assert.Equal(min.Y, sum[0].Y, 1);
+				Assert.True(Near(bmp, summary, (a.X + b.X) / 2, min.Y));
+			}
+		}
+
+		[Theory]
+		[InlineData(SortAreasBy.Nothing, new[] { 0, 1, 2 })]
+		[InlineData(SortAreasBy.MaxValue, new[] { 0, 2, 1 })]
+		[InlineData(SortAreasBy.Sum, new[] { 1, 0, 2 })]
+		public void SortAreasByOrdersTheLines(SortAreasBy sort, int[] order)
+		{
+			LineChart chart = new LineChart(LineTypes.Area);
+			double[] x = { 1, 2, 3, 4 };
+			chart.XData = new double[][] { x, x, x };
+			chart.YData = new double[][] { new double[] { 50, 0, 0, 0 }, new double[] { 10, 10, 10, 10 }, new double[] { 30, 30, 30, 0 } };
+			chart.MultiColored = true;
+			SolidBrush[] brushes = { new SolidBrush(Color.Olive), new SolidBrush(Color.Teal), new SolidBrush(Color.Navy) };
+			foreach (SolidBrush brush in brushes)
+				chart.ChartBrushes.Add(brush);
+			chart.SortAreasBy = sort;
+			Draw(chart);
+
+			for (int i = 0; i < order.Length; i++)
+				Assert.Same(brushes[order[i]], LineAt(chart, i).brush);
+		}
+
+		// The points are sorted along the categories, and a series crossing the axis between two
+		// points gets the crossing point, so both halves of the area reach the axis.
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void AreaIsFilledAcrossTheAxisItCrosses(bool horizontal)
+		{
+			LineChart chart = NewChart(LineTypes.Area, horizontal, new double[] { 20, 40, 10, 30 }, new double[] { -1, 2, -2, 1 });
+			Bitmap bmp = Draw(chart);
+
+			PointF[] coords = LineAt(chart, 0).coords;
+			Assert.Equal(5, coords.Length);
+			PointF cross = coords[2];
+			if (horizontal)
+			{
+				Assert.Equal(chart.XAxis_StartCoord.Y, cross.Y, 1);
+				Assert.Equal(BrushColor, At(bmp, cross.X - 8, cross.Y - 3));
+				Assert.Equal(BrushColor, At(bmp, cross.X - 8, cross.Y + 3));
+			}
+			else
+			{
+				Assert.Equal(chart.YAxis_StartCoord.X, cross.X, 1);
+				Assert.Equal(BrushColor, At(bmp, cross.X - 3, cross.Y + 8));
+				Assert.Equal(BrushColor, At(bmp, cross.X + 3, cross.Y + 8));
+			}
+		}
+
+		// A point the series really has on the Y axis gets its marker; the inserted crossing point
+		// does not.
+		[Theory]
+		[InlineData(new double[] { -2, 0, 2 }, new double[] { 10, 20, 30 }, true)]
+		[InlineData(new double[] { -2, 2 }, new double[] { 10, 30 }, false)]
+		public void OnlyDataPointsOnTheAxisGetMarkers(double[] x, double[] y, bool marker)
+		{
+			LineChart chart = NewChart(LineTypes.XYScatter, false, y, x);
+			Bitmap bmp = Draw(chart);
+
+			PointF onAxis = Array.Find(LineAt(chart, 0).coords, p => p.X == chart.YAxis_StartCoord.X);
+			Assert.Equal(chart.YAxis_StartCoord.X, onAxis.X);
+			Assert.Equal(marker, At(bmp, onAxis.X + 3, onAxis.Y) == ShapeColor);
+		}
+	}
+}
