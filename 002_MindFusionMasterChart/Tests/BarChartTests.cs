@@ -5,6 +5,7 @@ using System.Globalization;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
+using static MindFusion.MasterChart.Tests.Drawing;
 
 namespace MindFusion.MasterChart.Tests
 {
@@ -14,30 +15,6 @@ namespace MindFusion.MasterChart.Tests
 		static readonly double[] SetB = { 45, 20, -30 };
 		// The average of SetA, the summary value of the summary tests.
 		const double Average = 25;
-
-		// Draws the chart into a new white bitmap; labels are formatted with the invariant culture.
-		static Bitmap Draw(Chart chart, int width = 900, int height = 700)
-		{
-			Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
-			Bitmap bmp = new Bitmap(width, height);
-			Graphics g = Graphics.FromImage(bmp);
-			g.Clear(Color.White);
-			chart.ChartGraphics = g;
-			try
-			{
-				chart.DrawChart();
-			}
-			catch
-			{
-				// A draw that fails while measuring leaves the Graphics busy; disposing it would
-				// throw and hide the draw's exception.
-				GC.SuppressFinalize(g);
-				throw;
-			}
-			chart.ChartGraphics = null;
-			g.Dispose();
-			return bmp;
-		}
 
 		// A chart with blue bars, a lime brush for the summary values and no labels on the
 		// category axis, whose labels would cover the negative bars.

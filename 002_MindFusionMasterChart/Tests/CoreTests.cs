@@ -5,35 +5,12 @@ using System.Drawing.Drawing2D;
 using System.Globalization;
 using System.Threading;
 using Xunit;
+using static MindFusion.MasterChart.Tests.Drawing;
 
 namespace MindFusion.MasterChart.Tests
 {
 	public class CoreTests
 	{
-		// Draws the chart into a new bitmap; labels are formatted with the invariant culture.
-		static Bitmap Draw(Chart chart, int width = 800, int height = 600)
-		{
-			Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
-			Bitmap bmp = new Bitmap(width, height);
-			Graphics g = Graphics.FromImage(bmp);
-			g.Clear(Color.White);
-			chart.ChartGraphics = g;
-			try
-			{
-				chart.DrawChart();
-			}
-			catch
-			{
-				// A draw that fails while measuring leaves the Graphics busy; disposing it would
-				// throw and hide the draw's exception.
-				GC.SuppressFinalize(g);
-				throw;
-			}
-			chart.ChartGraphics = null;
-			g.Dispose();
-			return bmp;
-		}
-
 		static LineChart NewLineChart(double[] x, double[] y)
 		{
 			LineChart chart = new LineChart(LineTypes.Line);

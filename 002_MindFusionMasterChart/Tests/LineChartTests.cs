@@ -3,6 +3,7 @@ using System.Drawing;
 using System.Globalization;
 using System.Threading;
 using Xunit;
+using static MindFusion.MasterChart.Tests.Drawing;
 
 namespace MindFusion.MasterChart.Tests
 {
@@ -12,20 +13,6 @@ namespace MindFusion.MasterChart.Tests
 		static readonly Color BrushColor = Color.FromArgb(60, 120, 250);
 		static readonly Color ShapeColor = Color.FromArgb(250, 160, 20);
 		static readonly float Sin45 = (float)Math.Sin(Math.PI / 4);
-
-		static Bitmap Draw(Chart chart)
-		{
-			Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
-			Bitmap bmp = new Bitmap(900, 700);
-			using (Graphics g = Graphics.FromImage(bmp))
-			{
-				g.Clear(Color.White);
-				chart.ChartGraphics = g;
-				chart.DrawChart();
-				chart.ChartGraphics = null;
-			}
-			return bmp;
-		}
 
 		// One series of values against categories; a horizontal chart takes its values on X.
 		static LineChart NewChart(LineTypes type, bool horizontal, double[] values, double[] categories)

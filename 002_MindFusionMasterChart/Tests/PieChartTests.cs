@@ -2,6 +2,7 @@ using System;
 using System.Collections;
 using System.Drawing;
 using Xunit;
+using static MindFusion.MasterChart.Tests.Drawing;
 
 namespace MindFusion.MasterChart.Tests
 {
@@ -21,19 +22,6 @@ namespace MindFusion.MasterChart.Tests
 			foreach (Color colour in colours)
 				chart.ChartBrushes.Add(new SolidBrush(colour));
 			return chart;
-		}
-
-		static Bitmap draw(PieChart chart)
-		{
-			Bitmap bmp = new Bitmap(700, 500);
-			using (Graphics g = Graphics.FromImage(bmp))
-			{
-				g.Clear(Color.White);
-				chart.ChartGraphics = g;
-				chart.DrawChart();
-				chart.ChartGraphics = null;
-			}
-			return bmp;
 		}
 
 		static PieChart.Pie pie(PieChart chart, int index)
@@ -91,7 +79,7 @@ namespace MindFusion.MasterChart.Tests
 		public void DrawsSlicesOfTheSeriesColoursAtTheDataAngles(PieTypes type, bool is3D, bool doughnut)
 		{
 			PieChart chart = makePie(type, new double[] { 1, 1, 2 });
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 			PieChart.Pie p = pie(chart, 0);
 			double ratio = is3D ? 0.7 : 1;
 
@@ -117,7 +105,7 @@ namespace MindFusion.MasterChart.Tests
 		public void GroupsDrawOnePiePerDataSet(PieTypes type, float radius1, float radius2)
 		{
 			PieChart chart = makePie(type, new double[] { 1, 1 }, new double[] { 3, 3 });
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 
 			Assert.Equal(2, chart.pies.Count);
 			Assert.Equal(radius1, pie(chart, 0).PieRadius, 0.01);
@@ -138,7 +126,7 @@ namespace MindFusion.MasterChart.Tests
 			PieChart chart = makePie(PieTypes.Pie2D, new double[] { 1, 1, 2 });
 			chart.PieceOut.Add(mode);
 			chart.PieceOutIndexes.Add(index);
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 
 			double[] middles = { 45, 135, 270 };
 			for (int i = 0; i < 3; i++)
@@ -162,7 +150,7 @@ namespace MindFusion.MasterChart.Tests
 		{
 			PieChart chart = makePie(type, new double[] { 1, 1, 2 });
 			chart.PieceOutIndexes.Add(0);
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 
 			PointF face = at(pie(chart, 0), part, 0, 0.7);
 			face.Y += 5;
@@ -181,7 +169,7 @@ namespace MindFusion.MasterChart.Tests
 			chart.InnerLabelTypes.Add(labelType);
 			chart.OuterLabels.Add(new ArrayList { "Red", "Lime", "Blue" });
 			chart.InnerLabels.Add(new ArrayList { "r", "l", "b" });
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 			PieChart.Pie p = pie(chart, 0);
 			double ratio = type == PieTypes.Pie3D ? 0.7 : 1;
 			bool shown = labelType != LabelType.Empty;
@@ -218,7 +206,7 @@ namespace MindFusion.MasterChart.Tests
 			chart.OuterLabelTypes.Add(LabelType.CustomText);
 			chart.OuterLabels.Add(new ArrayList { "first", "second", "third", "fourth", "fifth", "sixth", "seventh" });
 			chart.PiecePointers.Add(pointer);
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 
 			int count = 0;
 			ArrayList boxes = new ArrayList();
@@ -264,7 +252,7 @@ namespace MindFusion.MasterChart.Tests
 			PieChart chart = makePie(PieTypes.Pie2D, new double[] { 1, 1, 2 });
 			chart.MultiColored = multiColored;
 			chart.LegendLabels = new ArrayList { new ArrayList { "x", "y", "z" } };
-			Bitmap bmp = draw(chart);
+			Bitmap bmp = Draw(chart);
 
 			Assert.Single(chart.legends);
 			Legend legend = (Legend)chart.legends[0];
