@@ -1231,13 +1231,8 @@ namespace MindFusion.MasterChart
 		/// <param name="length">The length of the bar.</param>
 		private void drawHor3DSidePart(Brush brush, PointF topLeft, float width, float length) 
 		{
-			float depth = depth3D / 2;
-			float sinus = (float)Math.Sin(Math.PI / 4);
-			drawFace(new SolidBrush(ControlPaint.Light(getBrushColor(brush))), new PointF[] {
-				topLeft,
-				new PointF(topLeft.X + length, topLeft.Y),
-				new PointF(topLeft.X + length + depth, topLeft.Y - sinus * depth),
-				new PointF(topLeft.X + depth, topLeft.Y - sinus * depth)});
+			// the same face as a vertical bar's top, as wide as the bar is long
+			drawVert3DTop(brush, topLeft, length);
 		}
 
 		/// <summary>
@@ -1248,13 +1243,8 @@ namespace MindFusion.MasterChart
 		/// <param name="width">The width of the bar.</param>
 		private void drawHor3DTop(Brush brush, PointF end, float width) 
 		{
-			float depth = depth3D / 2;
-			float sinus = (float)Math.Sin(Math.PI / 4);
-			drawFace(new SolidBrush(ControlPaint.Dark(getBrushColor(brush))), new PointF[] {
-				end,
-				new PointF(end.X + depth, end.Y - sinus * depth),
-				new PointF(end.X + depth, end.Y + width - sinus * depth),
-				new PointF(end.X, end.Y + width)});
+			// the same face as a vertical bar's side at its end, as long as the bar is wide
+			drawVert3DSidePart(brush, end, 0, width);
 		}
 
 		/// <summary>
