@@ -296,6 +296,38 @@ namespace MindFusion.MasterChart.Tests
 			}
 		}
 
+		// Each clustered bar is labelled and filled as its own point: set m % 2, index m / 2.
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void ClusteredBarsTakeTheLabelAndBrushOfTheirPoint(bool horizontal)
+		{
+			BarChart chart = new BarChart(BarType.Clustered2D);
+			chart.Horizontal = horizontal;
+			chart.Data = new double[][] { new double[] { 10, 20, 30 }, new double[] { 15, 25, 35 } };
+			chart.MultiColored = true;
+			foreach (Color c in new[] { Color.Red, Color.Lime, Color.Blue, Color.Orange, Color.Purple, Color.Teal })
+				chart.ChartBrushes.Add(new SolidBrush(c));
+			(horizontal ? chart.YAxisSettings : chart.XAxisSettings).AxisLabelType = AxisLabelType.CustomText;
+			string[][] labels = { new[] { "A0", "A1", "A2" }, new[] { "B0", "B1", "B2" } };
+			if (horizontal)
+				chart.YLabels = labels;
+			else
+				chart.XLabels = labels;
+			Draw(chart);
+
+			// by length the bars are 10, 15, 20, 25, 30, 35: A0, B0, A1, B1, A2, B2
+			List<Bar> bars = new List<Bar>();
+			foreach (Bar bar in chart.bars)
+				bars.Add(bar);
+			bars.Sort((a, b) => ((float)a.heights[0]).CompareTo((float)b.heights[0]));
+			for (int k = 0; k < 6; k++)
+			{
+				Assert.Equal(labels[k % 2][k / 2], horizontal ? bars[k].yLabel : bars[k].xLabel);
+				Assert.Same(chart.ChartBrushes[k % 2 * 3 + k / 2], bars[k].brushes[0]);
+			}
+		}
+
 		[Fact]
 		public void ClearDataLeavesBareAxes()
 		{

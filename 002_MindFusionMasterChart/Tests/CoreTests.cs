@@ -225,6 +225,61 @@ namespace MindFusion.MasterChart.Tests
 			Assert.Contains(Color.Red.ToArgb(), new[] { bmp.GetPixel(x, y - 1).ToArgb(), bmp.GetPixel(x, y).ToArgb(), bmp.GetPixel(x, y + 1).ToArgb() });
 		}
 
+		// A series drawn with brush 0 (MultiColored off) has brush 0 in the legend too.
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void LegendSquaresHaveTheBrushesTheSeriesAreDrawnWith(bool multiColored)
+		{
+			LineChart chart = NewLineChart(new double[] { 1, 2 }, new double[] { 1, 2 });
+			chart.XData = new double[][] { new double[] { 1, 2 }, new double[] { 1, 2 } };
+			chart.YData = new double[][] { new double[] { 1, 2 }, new double[] { 2, 1 } };
+			chart.ChartBrushes.Add(new SolidBrush(Color.Green));
+			chart.MultiColored = multiColored;
+			chart.LegendLabels = new object[] { new[] { "blue", "green" } };
+			Draw(chart);
+
+			Legend legend = (Legend)chart.legends[0];
+			for (int i = 0; i < 2; i++)
+			{
+				Assert.Same(((Line)chart.lines[i]).brush, legend.Brushes[i]);
+				Assert.Same(chart.ChartBrushes[multiColored ? i : 0], legend.Brushes[i]);
+			}
+		}
+
+		// Each series of a line chart has its own row of dates (or column, on a horizontal
+		// chart's Y axis), and the chart grows by a row for the second one.
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void DateLabelRowsOfEverySeriesFitInTheChart(bool horizontal)
+		{
+			Func<int, SizeF> size = series =>
+			{
+				LineChart chart = new LineChart(LineTypes.Line);
+				chart.Horizontal = horizontal;
+				double[][] categories = new double[series][], values = new double[series][];
+				for (int i = 0; i < series; i++)
+				{
+					categories[i] = new double[] { 0, 1, 2, 3 };
+					values[i] = new double[] { 5 + i, 6, 7, 8 };
+				}
+				chart.XData = horizontal ? values : categories;
+				chart.YData = horizontal ? categories : values;
+				AxisSettings dates = horizontal ? chart.YAxisSettings : chart.XAxisSettings;
+				dates.AxisLabelType = AxisLabelType.DateTime;
+				dates.StartDateTime = new DateTime(2024, 1, 30);
+				dates.DateTimeFormat = "yyyy-MM-dd";
+				Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+				return chart.CalculateSize();
+			};
+			SizeF one = size(1), two = size(2);
+			if (horizontal)
+				Assert.True(two.Width > one.Width + 50, one + " " + two);
+			else
+				Assert.True(two.Height > one.Height + 10, one + " " + two);
+		}
+
 		[Fact]
 		public void SecondDrawStartsAfresh()
 		{

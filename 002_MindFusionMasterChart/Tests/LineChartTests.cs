@@ -111,6 +111,43 @@ namespace MindFusion.MasterChart.Tests
 			}
 		}
 
+		// 70 and -10 lie outside the value range and go with their categories 2 and 5: the
+		// points left are (1, 10), (3, 25) and (4, 55).
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void PointsOutsideTheValueRangeGoWithTheirCategories(bool horizontal)
+		{
+			LineChart chart = NewChart(LineTypes.Line, horizontal, new double[] { 10, 70, 25, 55, -10 }, new double[] { 1, 2, 3, 4, 5 });
+			AxisSettings values = horizontal ? chart.XAxisSettings : chart.YAxisSettings;
+			values.MinValue = 0;
+			values.MaxValue = 60;
+			Draw(chart);
+
+			PointF[] c = LineAt(chart, 0).coords;
+			Assert.Equal(3, c.Length);
+			Func<PointF, float> category = p => horizontal ? p.Y : p.X, value = p => horizontal ? p.X : p.Y;
+			Assert.InRange(category(c[1]) - category(c[0]), 2 * (category(c[2]) - category(c[1])) - 1, 2 * (category(c[2]) - category(c[1])) + 1);
+			Assert.InRange(value(c[2]) - value(c[1]), 2 * (value(c[1]) - value(c[0])) - 1, 2 * (value(c[1]) - value(c[0])) + 1);
+		}
+
+		// Both series take the one X list: each loses only its own point outside the range.
+		[Fact]
+		public void SeriesSharingTheirCategoriesLoseOnlyTheirOwnPoints()
+		{
+			LineChart chart = new LineChart(LineTypes.Line);
+			chart.XData = new double[][] { new double[] { 1, 2, 3 } };
+			chart.YData = new double[][] { new double[] { 10, 70, 30 }, new double[] { 20, 40, 50 } };
+			chart.YAxisSettings.MaxValue = 60;
+			Draw(chart);
+
+			PointF[] a = LineAt(chart, 0).coords, b = LineAt(chart, 1).coords;
+			Assert.Equal(2, a.Length);
+			Assert.Equal(3, b.Length);
+			Assert.Equal(b[0].X, a[0].X);
+			Assert.Equal(b[2].X, a[1].X);
+		}
+
 		[Fact]
 		public void Area3DPutsEachSeriesAtItsOwnDepth()
 		{

@@ -272,6 +272,38 @@ namespace MindFusion.MasterChart.Tests
 			}
 		}
 
+		[Fact]
+		public void ClearDataLeavesTheTitleAlone()
+		{
+			PieChart chart = makePie(PieTypes.Pie2D, new double[] { 1, 1, 2 });
+			chart.TitleText = "Title";
+			chart.OuterLabelTypes.Add(LabelType.CustomText);
+			chart.OuterLabels.Add(new ArrayList { "x", "y", "z" });
+			chart.LegendLabels = new ArrayList { new ArrayList { "x", "y", "z" } };
+			Draw(chart);
+			PieChart.Pie p = pie(chart, 0);
+
+			Bitmap cleared = new Bitmap(600, 400);
+			using (Graphics g = Graphics.FromImage(cleared))
+			{
+				g.Clear(Color.White);
+				chart.ChartGraphics = g;
+				chart.ClearData();
+				chart.ChartGraphics = null;
+			}
+			Assert.Empty(chart.Data);
+			Assert.Empty(chart.OuterLabels);
+			Assert.Empty(chart.LegendLabels);
+			Assert.True(darkPixels(cleared, new RectangleF(0, 0, 600, 90)) > 0);
+			// where the slices were, all is white, and the next draw has no slices either
+			Bitmap redrawn = Draw(chart, 600, 400);
+			foreach (double angle in new double[] { 45, 135, 270 })
+			{
+				Assert.Equal(Color.White.ToArgb(), pixel(cleared, at(p, 0.6, angle, 1)).ToArgb());
+				Assert.Equal(Color.White.ToArgb(), pixel(redrawn, at(p, 0.6, angle, 1)).ToArgb());
+			}
+		}
+
 		// Plain, the 3D walls are the lowest part; decorated, the labels, pointers, detached
 		// slice, division label and legend reach further.
 		[Theory]

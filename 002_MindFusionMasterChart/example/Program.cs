@@ -64,6 +64,9 @@ static class Program
 		{
 			BarChart bar = new BarChart((BarType)Enum.Parse(typeof(BarType), args[1]));
 			bar.Data = data;
+			// The X axis is labelled by data, so that each bar gets its number under it (the
+			// default AutoScale puts numeric ticks under the bars).
+			bar.XAxisSettings.AxisLabelType = AxisLabelType.ChartData;
 			chart = bar;
 		}
 		else if (args[0] == "line")

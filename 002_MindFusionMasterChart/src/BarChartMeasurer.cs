@@ -473,13 +473,14 @@ namespace MindFusion.MasterChart
 		}
 
 		// prepares the clustered bars: position m shows value m / n of set m % n, so that a
-		// cluster holds one value of each of the n sets, with a series gap after each cluster
+		// cluster holds one value of each of the n sets, with a series gap after each cluster;
+		// the category axis data is still set after set
 		private void prepareClusteredVertBars()
 		{
 			int sets = chart.YData.Count;
 			for(int m=0; m<chart.YAxisData.Count; m++)
 			{
-				AxisData xData = (AxisData)chart.XAxisData[m];
+				AxisData xData = (AxisData)chart.XAxisData[clusteredPoint(chart.YData, m)];
 				AxisData yData = (AxisData)chart.YAxisData[m];
 				float offset = m/sets*chart.distBtwBarSeriesCalc + m*(chart.barWidthCalc+chart.distBtwBarsCalc);
 				Bar bar = makeBar(xData, yData, xData.AxisDataBrush, offsetCorrection(xData, yData, offset), m%sets, m/sets);
@@ -496,12 +497,21 @@ namespace MindFusion.MasterChart
 			for(int m=0; m<chart.XAxisData.Count; m++)
 			{
 				AxisData xData = (AxisData)chart.XAxisData[m];
-				AxisData yData = (AxisData)chart.YAxisData[m];
+				AxisData yData = (AxisData)chart.YAxisData[clusteredPoint(chart.XData, m)];
 				float offset = m/sets*chart.distBtwBarSeriesCalc + m*(chart.barWidthCalc+chart.distBtwBarsCalc);
 				Bar bar = makeBar(xData, yData, yData.AxisDataBrush, offsetCorrection(xData, yData, offset), m%sets, m/sets);
 				setClusterLabel(ref bar, m/sets, m%sets, sets);
 				chart.bars.Add(bar);
 			}
+		}
+
+		// gives the index, in set after set order, of the point that clustered position m shows
+		private int clusteredPoint(IList data, int m)
+		{
+			int point = m/data.Count;
+			for(int set=0; set<m%data.Count; set++)
+				point += ((ArrayList)data[set]).Count;
+			return point;
 		}
 
 		// makes the bar of a point: its axis, inner and top labels and, given a brush, its part

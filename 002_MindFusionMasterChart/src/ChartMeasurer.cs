@@ -1521,8 +1521,11 @@ namespace MindFusion.MasterChart
 					summarySize.Height += maxLabelSize.Height;
 				}
 			}
-			// XDataSize.Height is not reset in the date path, so the summary height is added to
-			// whatever height is already set.
+			// A line chart's label band holds its stacked rows, as in the ChartData path. Other
+			// charts keep the height calculateDataSize measured, so the summary height is added
+			// to that.
+			if(chart.ChartType == ChartTypes.Line)
+				chart.XDataSize.Height = summarySize.Height;
 			if(chart.SummarizeXData)
 			{
 				chart.XDataSize.Height += chart.summarySize.Height;
@@ -2562,7 +2565,8 @@ namespace MindFusion.MasterChart
 		/// <summary>
 		/// Lays out a legend from (0,0): one square and one text per label, top to bottom, with 5
 		/// pixels between and around them and between each square and its text. Labels wider than
-		/// MaxLegendWidth are wrapped. Each square gets the chart brush of its index.
+		/// MaxLegendWidth are wrapped. Each square gets the chart brush that its series (line) or
+		/// point (bar) is drawn with: the brush of its index when MultiColored, else the first.
 		/// </summary>
 		internal void prepareAndCalculateLegend(ref Legend legend)
 		{
@@ -2590,7 +2594,8 @@ namespace MindFusion.MasterChart
 				}
 				labels.Add(label);
 				legend.LabelsTopLeftPoints.Add(new PointF(5, y));
-				legend.Brushes.Add(chart.ChartBrushes[i % chart.ChartBrushes.Count]);
+				legend.Brushes.Add(chart.MultiColored ?
+					chart.ChartBrushes[i % chart.ChartBrushes.Count] : chart.ChartBrushes[0]);
 
 				if(labelSize.Width > textWidth)
 					textWidth = labelSize.Width;

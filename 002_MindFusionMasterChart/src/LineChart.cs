@@ -2006,12 +2006,12 @@ namespace MindFusion.MasterChart
 					lineSpaceCalculator.checkXDataForMinMax();
 
 				if (!double.IsNaN(yAxisSettings.MinValue) || !double.IsNaN(yAxisSettings.MaxValue))	
-					lineSpaceCalculator.checkYDataForMinMax();
+					checkYDataForMinMax();
 			}
 			else
 			{
 				if (!double.IsNaN(yAxisSettings.MinValue) || !double.IsNaN(yAxisSettings.MaxValue))	
-					lineSpaceCalculator.checkYDataForMinMax();
+					checkYDataForMinMax();
 
 				if (!double.IsNaN(xAxisSettings.MinValue) || !double.IsNaN(xAxisSettings.MaxValue))	
 					lineSpaceCalculator.checkXDataForMinMax();			
@@ -2019,6 +2019,12 @@ namespace MindFusion.MasterChart
 
 			if (y2Data.Count > 0)
 				lineSpaceCalculator.checkY2DataForMinMax();
+
+			// The point arrays are made again for the points left within the bounds.
+			if (horizontal)
+				lineSpaceCalculator.completeAndParseHorData();
+			else
+				lineSpaceCalculator.completeAndParseVertData();
 
 			// set the date time values in the chartMeasurer and display the chart:
 			if (xAxisSettings.AxisLabelType == AxisLabelType.DateTime || yAxisSettings.AxisLabelType == AxisLabelType.DateTime
@@ -2051,6 +2057,8 @@ namespace MindFusion.MasterChart
 				yAxisSettings.MinValue = yAxisSettings.MaxValue;
 				yAxisSettings.MaxValue = temp;
 			}
+
+			lineSpaceCalculator.copySharedLists();
 
 			for (int i = 0; i < yData.Count; i++)
 			{
@@ -2087,7 +2095,9 @@ namespace MindFusion.MasterChart
 					// later ones left by one; subtracting j compensates. Example: deleting indexes
 					// 2 and 5 removes at 2, then at 4. A value below Min and above Max at once
 					// cannot occur after the swap, so no index is added twice.
-					newXData.RemoveAt((int)indexesToDelete[j] - j);
+					// A shorter X list has no X for the last values, which reuse its last X.
+					if (newXData.Count > (int)indexesToDelete[j] - j)
+						newXData.RemoveAt((int)indexesToDelete[j] - j);
 					newYData.RemoveAt((int)indexesToDelete[j] - j);
 					
 					// The guard compares the Y2 count with the removal counter j, not with the
@@ -2096,7 +2106,8 @@ namespace MindFusion.MasterChart
 					if (newY2Data.Count > j)
 						newY2Data.RemoveAt((int)indexesToDelete[j] - j);
 
-					newXLabelsData.RemoveAt((int)indexesToDelete[j] - j);
+					if (newXLabelsData.Count > (int)indexesToDelete[j] - j)
+						newXLabelsData.RemoveAt((int)indexesToDelete[j] - j);
 					newYLabelsData.RemoveAt((int)indexesToDelete[j] - j);
 					
 					if (newY2LabelsData.Count > j)

@@ -228,6 +228,24 @@ namespace MindFusion.MasterChart
 		}
 
 		/// <summary>
+		/// Gives each series that shares the last X or Y list (has none of its own) a copy of it,
+		/// so that a point left out of the axis range goes without moving another series' points.
+		/// </summary>
+		internal void copySharedLists()
+		{
+			while(chart.XData.Count > 0 && chart.XData.Count < chart.YData.Count)
+			{
+				chart.XData.Add(((ArrayList)chart.XData[chart.XData.Count - 1]).Clone());
+				chart.XLabels.Add(((ArrayList)chart.XLabels[chart.XLabels.Count - 1]).Clone());
+			}
+			while(chart.YData.Count > 0 && chart.YData.Count < chart.XData.Count)
+			{
+				chart.YData.Add(((ArrayList)chart.YData[chart.YData.Count - 1]).Clone());
+				chart.YLabels.Add(((ArrayList)chart.YLabels[chart.YLabels.Count - 1]).Clone());
+			}
+		}
+
+		/// <summary>
 		/// Checks all xdata points for only those that lay between xaxis minimum and maximum.
 		/// </summary>
 		internal void checkXDataForMinMax()
@@ -243,16 +261,21 @@ namespace MindFusion.MasterChart
 					chart.xAxisSettings.MaxValue = tmp;
 				}
 
+			copySharedLists();
+
 			for(int i = 0;i < chart.XData.Count;i++)
 			{
 				// Work is done on copies, and the lists in the chart are replaced with the
 				// filtered copies, so any outside reference to the old lists keeps every point.
 				ArrayList data = (ArrayList)((ArrayList)chart.XData[i]).Clone();
 				ArrayList labels = (ArrayList)((ArrayList)chart.XLabels[i]).Clone();
+				ArrayList yData = (ArrayList)((ArrayList)chart.YData[i]).Clone();
+				ArrayList yLabels = (ArrayList)((ArrayList)chart.YLabels[i]).Clone();
 
 				// Walking backwards keeps the remaining indices valid while removing. Labels are
 				// removed at the same index, so labels must be at least as long as the values, as
-				// the completion step ensures.
+				// the completion step ensures. The paired Y value and its label go too, where the
+				// Y list reaches that far.
 				for(int j = data.Count - 1;j >= 0;j--)
 				{
 					double tmp = (double)data[j];
@@ -260,10 +283,17 @@ namespace MindFusion.MasterChart
 					{
 						data.RemoveAt(j);
 						labels.RemoveAt(j);
+						if(j < yData.Count)
+						{
+							yData.RemoveAt(j);
+							yLabels.RemoveAt(j);
+						}
 					}
 				}
 				chart.XData[i] = data;
 				chart.XLabels[i] = labels;
+				chart.YData[i] = yData;
+				chart.YLabels[i] = yLabels;
 			}
 		}
 

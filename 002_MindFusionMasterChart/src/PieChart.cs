@@ -932,6 +932,21 @@ namespace MindFusion.MasterChart
 			}
 		}
 
+		/// <summary>
+		/// Removes the pies' data and labels and draws the chart without them: the title alone.
+		/// </summary>
+		public override void ClearData()
+		{
+			data.Clear();
+			xData.Clear();
+			yData.Clear();
+			innerLabels.Clear();
+			outerLabels.Clear();
+			divisionLabels.Clear();
+			legendLabels.Clear();
+			DrawChart();
+		}
+
 		#endregion
 		#region Member methods and properties
 		/// <summary>

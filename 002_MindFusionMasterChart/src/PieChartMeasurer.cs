@@ -52,7 +52,7 @@ namespace MindFusion.MasterChart
 			}
 
 			// The legends go one under another, at the right of the pies. Each square takes
-			// the brush the piece of its index takes.
+			// the brush the piece of its index takes, as prepareAndCalculateLegend gives it.
 			float legendTop = startPoint.Y;
 			for (int legInd = 0; legInd < chart.legends.Count; legInd++)
 			{
@@ -61,12 +61,6 @@ namespace MindFusion.MasterChart
 					continue;
 
 				prepareAndCalculateLegend(ref legend);
-				legend.Brushes = new BrushList();
-				for (int i = 0; i < legend.Labels.Count; i++)
-				{
-					legend.Brushes.Add(chart.MultiColored ?
-						chart.ChartBrushes[i % chart.ChartBrushes.Count] : chart.ChartBrushes[0]);
-				}
 				correctLegendCoordsWithOffset(right, legendTop, ref legend);
 				chart.legends[legInd] = legend;
 

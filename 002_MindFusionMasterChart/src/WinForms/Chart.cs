@@ -26,6 +26,9 @@ namespace MindFusion.MasterChart.WinForms
 
 		Image output = null;
 
+		// Set while ClearData draws the cleared chart into the chart image.
+		bool clearingData = false;
+
 		public Chart()
 		{
 			// The license is obtained before any other setup. If LicenseManager.Validate throws,
@@ -504,7 +507,7 @@ namespace MindFusion.MasterChart.WinForms
 		/// </summary>
 		public void ResetSubTitleFont()
 		{
-			theChart.SubTitleFont = null;
+			theChart.SubTitleFont = this._defaultSubTitleFont;
 		}
 
 		private bool ShouldSerializeSubTitleFont()
@@ -1206,6 +1209,19 @@ namespace MindFusion.MasterChart.WinForms
 
 		protected void updateChart()
 		{
+			// The axis settings that the cleared chart changes come here too; they must not
+			// replace the image ClearData is drawing on.
+			if (clearingData)
+				return;
+			newChartImage();
+			this.render();
+		}
+
+		/// <summary>
+		/// Makes a new, empty chart image of the chart's size.
+		/// </summary>
+		private void newChartImage()
+		{
 			// The previous chart image is released before a new one replaces it, because every
 			// appearance change comes through here.
 			if (output != null)
@@ -1229,7 +1245,6 @@ namespace MindFusion.MasterChart.WinForms
 			{
 				output = new Bitmap(this.metaRect.Width, this.metaRect.Height, g);
 			}
-			this.render();
 			g.Dispose();
 		}
 
@@ -1251,9 +1266,11 @@ namespace MindFusion.MasterChart.WinForms
 		/// </summary>
 		public void ClearData()
 		{
-			// renderClearData draws into the chart image that updateChart makes.
-			updateChart();
+			// Only the cleared chart is drawn into a fresh image.
+			newChartImage();
+			clearingData = true;
 			renderClearData();
+			clearingData = false;
 			this.Invalidate();
 		}
 
