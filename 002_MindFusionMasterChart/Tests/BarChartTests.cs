@@ -336,14 +336,7 @@ namespace MindFusion.MasterChart.Tests
 			chart.InnerLabels = new string[][] { new[] { "one", "two", "three" } };
 			Draw(chart);
 
-			Bitmap cleared = new Bitmap(900, 700);
-			using (Graphics g = Graphics.FromImage(cleared))
-			{
-				g.Clear(Color.White);
-				chart.ChartGraphics = g;
-				chart.ClearData();
-				chart.ChartGraphics = null;
-			}
+			Bitmap cleared = DrawCleared(chart);
 			Assert.Empty(FindBars(chart, cleared));
 			Assert.True(CountDark(cleared, 0, 0, 899, 699) > 0);
 			Assert.Empty(chart.InnerLabels);

@@ -10,6 +10,17 @@ namespace MindFusion.MasterChart.Tests
 		// Draws the chart into a new white bitmap; labels are formatted with the invariant culture.
 		public static Bitmap Draw(Chart chart, int width = 900, int height = 700)
 		{
+			return Render(chart, chart.DrawChart, width, height);
+		}
+
+		// Clears the chart's data, which draws the cleared chart into a new white bitmap.
+		public static Bitmap DrawCleared(Chart chart, int width = 900, int height = 700)
+		{
+			return Render(chart, chart.ClearData, width, height);
+		}
+
+		static Bitmap Render(Chart chart, Action draw, int width, int height)
+		{
 			Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
 			Bitmap bmp = new Bitmap(width, height);
 			Graphics g = Graphics.FromImage(bmp);
@@ -17,7 +28,7 @@ namespace MindFusion.MasterChart.Tests
 			chart.ChartGraphics = g;
 			try
 			{
-				chart.DrawChart();
+				draw();
 			}
 			catch
 			{

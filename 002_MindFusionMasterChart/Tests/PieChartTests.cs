@@ -283,14 +283,7 @@ namespace MindFusion.MasterChart.Tests
 			Draw(chart);
 			PieChart.Pie p = pie(chart, 0);
 
-			Bitmap cleared = new Bitmap(600, 400);
-			using (Graphics g = Graphics.FromImage(cleared))
-			{
-				g.Clear(Color.White);
-				chart.ChartGraphics = g;
-				chart.ClearData();
-				chart.ChartGraphics = null;
-			}
+			Bitmap cleared = DrawCleared(chart, 600, 400);
 			Assert.Empty(chart.Data);
 			Assert.Empty(chart.OuterLabels);
 			Assert.Empty(chart.LegendLabels);
