@@ -328,6 +328,41 @@ namespace MindFusion.MasterChart.Tests
 			}
 		}
 
+		// Category values that are no bar positions (2001..2004) still give each bar, and each
+		// part of a summary bar, its own slot.
+		[Theory]
+		[InlineData(BarType.Single2D, false)]
+		[InlineData(BarType.Summary2D, false)]
+		[InlineData(BarType.Single2D, true)]
+		[InlineData(BarType.Summary2D, true)]
+		public void BarsWithCategoryDataStandSideBySide(BarType type, bool horizontal)
+		{
+			double[] values = { 40, 20, 70, 10 };
+			BarChart chart = NewChart(type, horizontal, values);
+			chart.SummaryValues = new Summary[] { Summary.Average };
+			(horizontal ? chart.YAxisSettings : chart.XAxisSettings).AxisLabelType = AxisLabelType.ChartData;
+			double[][] years = { new double[] { 2001, 2002, 2003, 2004 } };
+			if (horizontal)
+				chart.YData = years;
+			else
+				chart.XData = years;
+			List<FoundBar> bars = FindBars(chart, Draw(chart));
+
+			Assert.Equal(4, bars.Count);
+			// above the average (35) a bar is split, and the lime part next to the axis is its own
+			for (int i = 0; i < 4; i++)
+				Assert.Equal((type == BarType.Summary2D && values[i] > 35 ? Color.Lime : Color.Blue).ToArgb(), bars[i].Near.ToArgb());
+			int gap = Math.Abs(bars[1].Start - bars[0].End);
+			Assert.InRange(Math.Abs(bars[3].Start - bars[2].End), gap - 1, gap + 1);
+			// each bar's value label stands over its middle
+			for (int i = 0; i < 4; i++)
+			{
+				Bar bar = (Bar)chart.bars[i];
+				float middle = (bars[i].Start + bars[i].End) / 2f;
+				Assert.InRange(horizontal ? bar.yLabelCoord.Y : bar.xLabelCoord.X, middle - 2, middle + 2);
+			}
+		}
+
 		[Fact]
 		public void ClearDataLeavesBareAxes()
 		{

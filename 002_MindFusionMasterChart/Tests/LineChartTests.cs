@@ -235,6 +235,31 @@ namespace MindFusion.MasterChart.Tests
 			}
 		}
 
+		// The markers of a scatter chart widen the plot; the Y2 axis, its ticks and its points
+		// move with it and stay on one scale.
+		[Theory]
+		[InlineData(false)]
+		[InlineData(true)]
+		public void Y2MarkersOfAScatterChartStandOnTheY2Axis(bool horizontal)
+		{
+			Color y2 = Color.FromArgb(170, 30, 170);
+			LineChart chart = NewChart(LineTypes.XYScatter, horizontal, new double[] { 10, 30, 20, 40 }, new double[] { 1, 2, 3, 4 });
+			chart.Y2Data = new double[][] { new double[] { 100, 300, 200, 400 } };
+			chart.Y2Shapes = new Shape[] { Shape.Square };
+			chart.Y2ShapeSizes = new int[] { 20 };
+			chart.Y2ShapeBrushes.Add(new SolidBrush(y2));
+			chart.Y2ShapePens.Add(new Pen(y2));
+			Bitmap bmp = Draw(chart);
+
+			// 400 is the top of the Y2 axis line, at its tick and with its marker centred on it
+			float top = chart.Y2Axis_StartCoord.Y;
+			float highestTick = float.MaxValue;
+			foreach (AxisData tick in chart.Y2Axis_AxisData)
+				highestTick = Math.Min(highestTick, tick.Coordinate.Y);
+			Assert.Equal(top, highestTick, 1);
+			Assert.Equal(y2, At(bmp, chart.Y2Axis_StartCoord.X - 5, top + 7));
+		}
+
 		[Theory]
 		[InlineData(SortAreasBy.Nothing, new[] { 0, 1, 2 })]
 		[InlineData(SortAreasBy.MaxValue, new[] { 0, 2, 1 })]

@@ -334,7 +334,8 @@ namespace MindFusion.MasterChart
 			for(int i=0; i<((ArrayList)chart.YData[0]).Count; i++)
 			{
 				AxisData xData = (AxisData)chart.XAxisData[i];
-				chart.bars.Add(makeBar(xData, (AxisData)chart.YAxisData[i], xData.AxisDataBrush, 0, 0, i));
+				AxisData yData = (AxisData)chart.YAxisData[i];
+				chart.bars.Add(makeBar(xData, yData, xData.AxisDataBrush, offsetCorrection(xData, yData, i*(chart.barWidthCalc+chart.distBtwBarsCalc)), 0, i));
 			}
 		}
 
@@ -343,8 +344,9 @@ namespace MindFusion.MasterChart
 		{
 			for(int i=0; i<((ArrayList)chart.XData[0]).Count; i++)
 			{
+				AxisData xData = (AxisData)chart.XAxisData[i];
 				AxisData yData = (AxisData)chart.YAxisData[i];
-				chart.bars.Add(makeBar((AxisData)chart.XAxisData[i], yData, yData.AxisDataBrush, 0, 0, i));
+				chart.bars.Add(makeBar(xData, yData, yData.AxisDataBrush, offsetCorrection(xData, yData, i*(chart.barWidthCalc+chart.distBtwBarsCalc)), 0, i));
 			}
 		}
 
@@ -445,9 +447,10 @@ namespace MindFusion.MasterChart
 			{
 				AxisData xData = (AxisData)chart.XAxisData[i];
 				AxisData yData = (AxisData)chart.YAxisData[i];
-				Bar bar = makeBar(xData, yData, null, 0, 0, i);
+				float wCorrect = offsetCorrection(xData, yData, i*(chart.barWidthCalc+chart.distBtwBarsCalc));
+				Bar bar = makeBar(xData, yData, null, wCorrect, 0, i);
 				foreach(AxisData part in summaryParts(yData))
-					addBarPart(ref bar, xData, part, part.AxisDataBrush, 0);
+					addBarPart(ref bar, xData, part, part.AxisDataBrush, wCorrect);
 				if(chart.BarType==BarType.Summary3DStacked)
 					calculateStackedBarTop(ref bar);
 				chart.bars.Add(bar);
@@ -463,9 +466,10 @@ namespace MindFusion.MasterChart
 			{
 				AxisData xData = (AxisData)chart.XAxisData[i];
 				AxisData yData = (AxisData)chart.YAxisData[i];
-				Bar bar = makeBar(xData, yData, null, 0, 0, i);
+				float wCorrect = offsetCorrection(xData, yData, i*(chart.barWidthCalc+chart.distBtwBarsCalc));
+				Bar bar = makeBar(xData, yData, null, wCorrect, 0, i);
 				foreach(AxisData part in summaryParts(xData))
-					addBarPart(ref bar, part, yData, part.AxisDataBrush, 0);
+					addBarPart(ref bar, part, yData, part.AxisDataBrush, wCorrect);
 				if(chart.BarType==BarType.Summary3DStacked)
 					calculateStackedBarTop(ref bar);
 				chart.bars.Add(bar);

@@ -865,6 +865,7 @@ namespace MindFusion.MasterChart
 			{
 				AxisData ad = (AxisData)chart.Y2Axis_AxisData[i];
 				ad.Coordinate.X += leftAdd + rightAdd;
+				ad.Coordinate.Y += bottomAdd;
 				chart.Y2Axis_AxisData[i] = ad;
 			}
 			//Y2 coords
@@ -874,6 +875,7 @@ namespace MindFusion.MasterChart
 				for(int j=0 ; j<tempCoords.Length; j++)
 				{
 					tempCoords[j].X += leftAdd;
+					tempCoords[j].Y += bottomAdd;
 				}
 				chart.Coordinates2[i] = tempCoords;
 			}
@@ -882,6 +884,7 @@ namespace MindFusion.MasterChart
 			{
 				AxisData ad = (AxisData)chart.Y2AxisData[i];
 				ad.Coordinate.X += leftAdd + rightAdd;
+				ad.Coordinate.Y += bottomAdd;
 				chart.Y2AxisData[i] = ad;
 			}
 		}
