@@ -363,6 +363,39 @@ namespace MindFusion.MasterChart.Tests
 			}
 		}
 
+		// A summary value equal to a bar's value is drawn over the bar's own part, also when a
+		// smaller summary value splits the bar.
+		[Fact]
+		public void SummaryEqualToTheValueCoversTheBar()
+		{
+			BarChart chart = NewChart(BarType.Summary2D, false, SetA);
+			chart.SummaryValues = new Summary[] { Summary.Max, Summary.Average };
+			Bitmap bmp = Draw(chart);
+			FoundBar tallest = FindBars(chart, bmp)[2];
+			int axis = (int)Math.Round(chart.XAxis_StartCoord.Y);
+			Color top = bmp.GetPixel((tallest.Start + tallest.End) / 2, axis - (int)tallest.Length + 3);
+			Assert.Equal(Color.Lime.ToArgb(), top.ToArgb());
+		}
+
+		// a series distance set without a bar width or gap is kept
+		[Fact]
+		public void SeriesDistanceIsKept()
+		{
+			BarChart chart = NewChart(BarType.DataGroups2D, false, SetA, SetB);
+			chart.DistBtwBarSeries = 40;
+			List<FoundBar> bars = FindBars(chart, Draw(chart));
+			int gap = bars[2].Start - bars[1].End, seriesGap = bars[3].Start - bars[2].End;
+			Assert.InRange(seriesGap - gap, 39, 41);
+		}
+
+		// null series are left out, however many stand in a row
+		[Fact]
+		public void NullSeriesAreLeftOut()
+		{
+			BarChart chart = NewChart(BarType.DataGroups2D, false, SetA, null, null, SetB);
+			Assert.Equal(6, FindBars(chart, Draw(chart)).Count);
+		}
+
 		[Fact]
 		public void ClearDataLeavesBareAxes()
 		{

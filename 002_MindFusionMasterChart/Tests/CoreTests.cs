@@ -153,14 +153,16 @@ namespace MindFusion.MasterChart.Tests
 		}
 
 		[Theory]
-		[InlineData(double.NaN, new double[] { 4, 10, 1, 16, 7 })]
-		[InlineData(12, new double[] { 4, 10, 1, 7 })]
+		[InlineData(double.NaN, new double[] { 4, 10, 1, 16, 5, 7 })]
+		[InlineData(12, new double[] { 4, 10, 1, 5, 7 })]
 		public void SummaryValuesInsideTheAxisRangeAreShown(double yMax, double[] expected)
 		{
 			LineChart chart = NewLineChart(new double[] { 1, 2, 3, 4 }, new double[] { 1, 2, 3, 10 });
 			chart.YAxisSettings.MaxValue = yMax;
 			// A summary kind given twice is shown once.
 			chart.SummaryValues = new Summary[] { Summary.Average, Summary.Max, Summary.Min, Summary.Sum, Summary.Max };
+			// a custom value without a text keeps the next value and text together
+			chart.AddCustomSummary(5.0, null);
 			chart.AddCustomSummary(7.0, "seven");
 			Draw(chart);
 

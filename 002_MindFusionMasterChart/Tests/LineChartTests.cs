@@ -260,6 +260,16 @@ namespace MindFusion.MasterChart.Tests
 			Assert.Equal(y2, At(bmp, chart.Y2Axis_StartCoord.X - 5, top + 7));
 		}
 
+		// A marker on the X axis at the top of the plot gets room for its whole extent.
+		[Fact]
+		public void AxisMarkersFitInTheChart()
+		{
+			LineChart chart = NewChart(LineTypes.XScatter, false, new double[] { -10, -30, -20, -40 }, new double[] { -1, -2, -3, -4 });
+			chart.ShapeSizes = new float[] { 80 };
+			Draw(chart);
+			Assert.True(chart.XAxis_StartCoord.Y >= 40, "the marker's top at " + (chart.XAxis_StartCoord.Y - 40));
+		}
+
 		[Theory]
 		[InlineData(SortAreasBy.Nothing, new[] { 0, 1, 2 })]
 		[InlineData(SortAreasBy.MaxValue, new[] { 0, 2, 1 })]

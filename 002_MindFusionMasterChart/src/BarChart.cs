@@ -751,7 +751,10 @@ namespace MindFusion.MasterChart
 				// some default settings
 				barWidthCalc = 20;
 				distBtwBarsCalc = 10;
-				distBtwBarSeriesCalc = 10;
+				if(distBtwBarSeriesCalc == 0) 
+				{
+					distBtwBarSeriesCalc = 10;
+				}
 				xAxisLengthCalc = (barWidthCalc + distBtwBarsCalc) * totalCoords;
 				xAxisLengthCalc += distBtwBarSeriesCalc * barSeriesCount;
 			}
@@ -914,7 +917,10 @@ namespace MindFusion.MasterChart
 				// some default settings
 				barWidthCalc = 20;
 				distBtwBarsCalc = 10;
-				distBtwBarSeriesCalc = 10;
+				if(distBtwBarSeriesCalc == 0) 
+				{
+					distBtwBarSeriesCalc = 10;
+				}
 				yAxisLengthCalc = (barWidthCalc + distBtwBarsCalc) * totalCoords;
 				yAxisLengthCalc += distBtwBarSeriesCalc * barSeriesCount;
 			}
@@ -1312,6 +1318,7 @@ namespace MindFusion.MasterChart
 						drawBrush,
 						currentBar.topLabelCoord, 
 						format);
+					format.Dispose();
 				}
 			}
 			else 
@@ -1420,6 +1427,7 @@ namespace MindFusion.MasterChart
 							currentBar.topLabelCoord.Y), 
 							format);
 					}
+					format.Dispose();
 				}
 			}
 			drawBrush.Dispose();
@@ -1931,7 +1939,7 @@ namespace MindFusion.MasterChart
 			{
 				if(xData[i] == null) 
 				{
-					xData.RemoveAt(i);
+					xData.RemoveAt(i--);
 				}
 				else 
 				{
@@ -1952,7 +1960,7 @@ namespace MindFusion.MasterChart
 			{
 				if(yData[i] == null) 
 				{
-					yData.RemoveAt(i);
+					yData.RemoveAt(i--);
 				}
 				else 
 				{
@@ -1972,7 +1980,7 @@ namespace MindFusion.MasterChart
 			{
 				if(data[i] == null) 
 				{
-					data.RemoveAt(i);
+					data.RemoveAt(i--);
 				}
 				else 
 				{
@@ -1993,7 +2001,7 @@ namespace MindFusion.MasterChart
 			{
 				if(xLabels[i] == null) 
 				{
-					xLabels.RemoveAt(i);
+					xLabels.RemoveAt(i--);
 				}
 				else 
 				{
@@ -2013,7 +2021,7 @@ namespace MindFusion.MasterChart
 			{
 				if(yLabels[i] == null) 
 				{
-					yLabels.RemoveAt(i);
+					yLabels.RemoveAt(i--);
 				}
 				else 
 				{
@@ -2210,14 +2218,14 @@ namespace MindFusion.MasterChart
 			{
 				if(y2Data[i] == null) 
 				{
-					y2Data.RemoveAt(i);
+					y2Data.RemoveAt(i--);
 				}
 			}
 			for(i = 0; i < y2Labels.Count; i++) 
 			{
 				if(y2Labels[i] == null) 
 				{
-					y2Labels.RemoveAt(i);
+					y2Labels.RemoveAt(i--);
 				}
 
 			}

@@ -91,12 +91,12 @@ namespace MindFusion.MasterChart
 						AxisData tempData = (AxisData)parts[j];
 						if(tempData.Number==data.Number)
 						{
-							// A match before the last part inserts the summary in front of it. A
+							// A match before the last part inserts the summary right behind it. A
 							// match on the last part appends it, so the summary always ends up
 							// after that part.
 							if(j<parts.Count-1)
 							{
-								parts.Insert(j, part);
+								parts.Insert(j+1, part);
 								break;
 							}
 							else							

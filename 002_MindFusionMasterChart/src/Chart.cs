@@ -775,6 +775,10 @@ namespace MindFusion.MasterChart
 			{
 				customSummaries.Add(summaryText);
 			}
+			else
+			{
+				customSummaries.Add("");
+			}
 		}
 
 		/// <summary>
@@ -788,6 +792,10 @@ namespace MindFusion.MasterChart
 			if (summaryText!=null)
 			{
 				customSummaries.Add(summaryText);
+			}
+			else
+			{
+				customSummaries.Add("");
 			}
 		}	
 
@@ -804,6 +812,10 @@ namespace MindFusion.MasterChart
 			{
 				customSummaries.Add(summaryText);
 			}
+			else
+			{
+				customSummaries.Add("");
+			}
 		}
 
 		/// <summary>
@@ -818,6 +830,10 @@ namespace MindFusion.MasterChart
 			if (summaryText!=null)
 			{
 				customSummaries.Add(summaryText);
+			}
+			else
+			{
+				customSummaries.Add("");
 			}
 		}
 
@@ -1213,7 +1229,7 @@ namespace MindFusion.MasterChart
 						//mirrors
 						RectangleF drawingSize = chartMeasurer.measureString(y2AxisSettings.DivisionLabel, labelFont, 0, true, false);
 						drawingSize.Location = new PointF(startCoordinate.X, startCoordinate.Y-drawingSize.Height/2);
-						g.DrawString(y2AxisSettings.DivisionLabel, this.labelFont, myBrush, startCoordinate.X, startCoordinate.Y  , myFormat );
+						g.DrawString(y2AxisSettings.DivisionLabel, this.labelFont, myBrush, drawingSize, myFormat );
 
 						drawingSize = chartMeasurer.measureString(y2AxisSettings.AxisLabel, labelFont, 0, true, false);
 						//mirror

@@ -110,8 +110,8 @@ namespace MindFusion.MasterChart
 			string res = "";
 			string curLine = "";
 			bool enoughSpace = false;
-			// Only text longer than maxChars is rebuilt into res. Shorter text leaves res as it
-			// was initialised.
+			// Only text longer than maxChars is rebuilt into res. Shorter text is returned as it
+			// is.
 			if(Text.Length > maxChars)
 			{
 				//words
@@ -203,6 +203,8 @@ namespace MindFusion.MasterChart
 					}
 				}
 			}
+			else
+				res = Text;
 
 			return res;
 		}
@@ -2503,7 +2505,10 @@ namespace MindFusion.MasterChart
 			// Empty text returns a zero rectangle before any measuring, so callers can pass unset
 			// captions.
 			if(text.Length == 0)
+			{
+				theFormat.Dispose();
 				return measurements;
+			}
 
 			if(!vertical && !inColumn)
 			{
@@ -2559,6 +2564,9 @@ namespace MindFusion.MasterChart
 					measurements.Height *= text.Length;
 				}
 			}
+			if(theRegion[0] != null)
+				theRegion[0].Dispose();
+			theFormat.Dispose();
 			return measurements;
 		}
 
@@ -2584,7 +2592,7 @@ namespace MindFusion.MasterChart
 				SizeF labelSize = calculateTextSize(label, chart.LegendFont);
 				if(labelSize.Width > chart.MaxLegendWidth)
 				{
-					// An empty result means the label fits or nothing fits; it is kept then.
+					// An empty result means nothing fits; the label is kept then.
 					string wrapped = splitWordsInLongTexts(label, (int)chart.MaxLegendWidth, chart.LegendFont);
 					if(wrapped.Length > 0)
 					{

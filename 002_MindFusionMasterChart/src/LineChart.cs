@@ -2367,19 +2367,22 @@ namespace MindFusion.MasterChart
 				if (shapePens.Count > shapeBrushes.Count)
 				{                    
 					// Brushes are padded by cycling from the start of the list. Example: 2 brushes
-					// and 5 pens give brushes 0,1,0,1,0, because Count grows as items are added.
+					// and 5 pens give brushes 0,1,0,1,0, as each padding brush repeats the one
+					// count places before it.
+					int count = shapeBrushes.Count;
 					for (int i = shapeBrushes.Count; i < shapePens.Count; i++)
 					{
-						Brush temp = shapeBrushes[i - shapeBrushes.Count];
+						Brush temp = shapeBrushes[i - count];
 						shapeBrushes.Add(temp);
 					}
 				}
 				else
 				{
 					// Pens are padded by cycling from the start, the same way brushes are.
+					int count = shapePens.Count;
 					for (int i = shapePens.Count; i < shapeBrushes.Count; i++)
 					{
-						Pen temp = shapePens[i - shapePens.Count];
+						Pen temp = shapePens[i - count];
 						shapePens.Add(temp);
 					}
 				}
@@ -2442,17 +2445,19 @@ namespace MindFusion.MasterChart
 			{             
 				if (y2ShapePens.Count > y2ShapeBrushes.Count)
 				{                    
+					int count = y2ShapeBrushes.Count;
 					for (int i = y2ShapeBrushes.Count; i < y2ShapePens.Count; i++)
 					{
-						Brush temp = y2ShapeBrushes[i - y2ShapeBrushes.Count];
+						Brush temp = y2ShapeBrushes[i - count];
 						y2ShapeBrushes.Add(temp);
 					}
 				}
 				else
 				{
+					int count = y2ShapePens.Count;
 					for (int i = y2ShapePens.Count; i < y2ShapeBrushes.Count; i++)
 					{
-						Pen temp = y2ShapePens[i - y2ShapePens.Count];
+						Pen temp = y2ShapePens[i - count];
 						y2ShapePens.Add(temp);
 					}
 				}

@@ -745,33 +745,33 @@ namespace MindFusion.MasterChart
 				}
 			}
 
-			// For markers on the axes (XScatter, YScatter), only the part of half the marker size
+			// For markers on the axes (XScatter, YScatter), only the part of the marker extent
 			// that does not fit between the axis crossing and the plot edge is added. For example,
-			// a marker extent of 12 with 4 px under the X axis adds 2.
+			// a marker extent of 12 with 4 px under the X axis adds 8.
 			if(((chart.LineType & LineTypes.XScatter) > 0) || ((chart.LineType & LineTypes.YScatter) > 0))
 			{
 				float underXAxis = chart.XAxis_StartCoord.Y - chart.YAxis_StartCoord.Y;
-				if(biggestShapeSize / 2 - underXAxis > bottomAdd)
+				if(biggestShapeSize - underXAxis > bottomAdd)
 				{
-					bottomAdd = biggestShapeSize / 2 - underXAxis;
+					bottomAdd = biggestShapeSize - underXAxis;
 				}
 
 				float overXAxis = chart.YAxis_StartCoord.Y + chart.yAxisLengthCalc - chart.XAxis_StartCoord.Y;
-				if(biggestShapeSize / 2 - overXAxis > topAdd)
+				if(biggestShapeSize - overXAxis > topAdd)
 				{
-					topAdd = biggestShapeSize / 2 - overXAxis;
+					topAdd = biggestShapeSize - overXAxis;
 				}
 
 				float rightOfYAxis = chart.XAxis_StartCoord.X + chart.xAxisLengthCalc - chart.YAxis_StartCoord.X;
-				if(biggestShapeSize / 2 - rightOfYAxis > rightAdd)
+				if(biggestShapeSize - rightOfYAxis > rightAdd)
 				{
-					rightAdd = biggestShapeSize / 2 - rightOfYAxis;
+					rightAdd = biggestShapeSize - rightOfYAxis;
 				}
 
 				float leftOfYAxis = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-				if(biggestShapeSize / 2 - leftOfYAxis > leftAdd)
+				if(biggestShapeSize - leftOfYAxis > leftAdd)
 				{
-					leftAdd = biggestShapeSize / 2 - leftOfYAxis;
+					leftAdd = biggestShapeSize - leftOfYAxis;
 				}
 			}
 			

@@ -845,6 +845,7 @@ namespace MindFusion.MasterChart
 			// Pie2D | Doughnut3DPout. Without this, drawPies would match none of its branches
 			// and draw nothing.
 			bool isCreated = false;
+			Bitmap bmp = null;
 			//explode exception
 			if ((pieType & PieTypes.Pie3DPout) > 0 && (pieType & PieTypes.Pie2D) == 0 && (pieType & PieTypes.Pie3D) == 0 && (pieType & PieTypes.Doughnut2D) == 0 && (pieType & PieTypes.Doughnut3D) == 0)
 			{
@@ -874,11 +875,12 @@ namespace MindFusion.MasterChart
 				innerLabels = validateTextArray(innerLabels); 
 			
 			// With no target Graphics, measuring and drawing go to a throwaway 100x100 bitmap.
-			// CalculateSize can then compute a size before the control has painted. The field is
-			// cleared again at the end, so a later paint does not draw onto that bitmap.
+			// CalculateSize can then compute a size before the control has painted. Both are
+			// disposed and the field is cleared at the end, so a later paint does not draw onto
+			// that bitmap.
 			if (g == null) 
 			{
-				Bitmap bmp = new Bitmap(100,100);
+				bmp = new Bitmap(100,100);
 				g = Graphics.FromImage(bmp);
 				
 				isCreated = true;
@@ -928,7 +930,9 @@ namespace MindFusion.MasterChart
 
 			if (isCreated)
 			{
+				g.Dispose();
 				g = null;
+				bmp.Dispose();
 			}
 		}
 
@@ -964,13 +968,12 @@ namespace MindFusion.MasterChart
 			ArrayList values;
 			double tempValue;
 			
-			// Removing inside a forward loop skips the element after each removed null, so a
-			// second null in a row stays.
+			// Each removal steps the index back, so a second null in a row is removed too.
 			for (int XPointer = 0; XPointer < xData.Count; XPointer++)
 			{
 				if (xData[XPointer] == null)
 				{
-					xData.RemoveAt(XPointer);
+					xData.RemoveAt(XPointer--);
 				}
 			}
 
@@ -992,7 +995,7 @@ namespace MindFusion.MasterChart
 			{
 				if (data[i] == null)
 				{
-					data.RemoveAt(i);
+					data.RemoveAt(i--);
 				}
 			}
 			// change the type of elements of data to double
@@ -1013,7 +1016,7 @@ namespace MindFusion.MasterChart
 			{
 				if (yData[i] == null)
 				{
-					yData.RemoveAt(i);
+					yData.RemoveAt(i--);
 				}
 			}
 

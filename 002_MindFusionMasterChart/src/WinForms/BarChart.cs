@@ -531,14 +531,13 @@ namespace MindFusion.MasterChart.WinForms
 		{ 
 			get { return chart.SummaryValues; }
 
-			// Unlike the other data setters, this one neither calls updateChart nor calls
-			// Invalidate, so new summary values appear only after some other change rebuilds and
-			// repaints the chart.
 			set
 			{ 
 				if (chart.SummaryValues != value)
 				{
 					chart.SummaryValues = value;
+					updateChart();
+					Invalidate();
 				}
 			}
 		}

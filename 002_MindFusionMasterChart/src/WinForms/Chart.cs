@@ -1149,8 +1149,8 @@ namespace MindFusion.MasterChart.WinForms
 					this.resizeType = value;
 					// The chart is rebuilt before the scroll bars are reset, because their ranges
 					// are computed from the new image size. When leaving Scrollable, the bars are
-					// removed and set to null, and the paint code only reads them in Scrollable
-					// mode.
+					// removed, disposed and set to null, and the paint code only reads them in
+					// Scrollable mode.
 					this.updateChart();
 					if (this.resizeType == ResizeType.Scrollable)
 						this.resetScrollBars();
@@ -1158,6 +1158,11 @@ namespace MindFusion.MasterChart.WinForms
 					{
 						this.Controls.Remove(this.hScrollBar);
 						this.Controls.Remove(this.vScrollBar);
+						if (hScrollBar != null)
+						{
+							hScrollBar.Dispose();
+							vScrollBar.Dispose();
+						}
 						hScrollBar = null;
 						vScrollBar = null;
 					}

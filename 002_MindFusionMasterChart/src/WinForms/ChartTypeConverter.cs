@@ -104,8 +104,8 @@ namespace MindFusion.MasterChart.WinForms
 		/// <seealso cref="TypeConverter.ConvertTo"/>
 		public override object ConvertTo(ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value, Type destinationType)
 		{
-			// The value is dereferenced here without a null check.
-			if (destinationType == typeof(string))
+			// A null value is left to the base converter, which gives an empty string.
+			if (destinationType == typeof(string) && value != null)
 				return value.ToString();
 
 			return base.ConvertTo(context, culture, value, destinationType);
