@@ -332,5 +332,38 @@ namespace MindFusion.MasterChart.Tests
 			Assert.Equal(chart.YAxis_StartCoord.X, onAxis.X);
 			Assert.Equal(marker, At(bmp, onAxis.X + 3, onAxis.Y) == ShapeColor);
 		}
+
+		// Two series on one Y list and one Y2 list, of other lengths than the points: a series
+		// without a list takes the last one, and a horizontal chart's points follow its X lists.
+		// A Y2 point takes the X of the primary point at its index, or of the last one.
+		[Theory]
+		[InlineData(true, false, AxisLabelType.Empty)]
+		[InlineData(true, false, AxisLabelType.DateTime)]
+		[InlineData(true, true, AxisLabelType.Empty)]
+		[InlineData(true, true, AxisLabelType.CustomText)]
+		[InlineData(false, true, AxisLabelType.DateTime)]
+		public void SeriesTakeTheirPointsFromListsOfOtherLengths(bool horizontal, bool y2, AxisLabelType type)
+		{
+			LineChart chart = new LineChart(LineTypes.Line);
+			chart.Horizontal = horizontal;
+			chart.XData = new double[][] { new double[] { 10, 20 }, new double[] { 15, 25 } };
+			chart.YData = new double[][] { new double[] { 1, 2, 3 } };
+			if (y2)
+				chart.Y2Data = new double[][] { new double[] { 5, 6, 7, 8 } };
+			(y2 ? chart.Y2AxisSettings : chart.YAxisSettings).AxisLabelType = type;
+			Draw(chart);
+
+			PointF[] first = (PointF[])chart.Coordinates[0];
+			for (int i = 1; i < chart.Coordinates.Count; i++)
+				for (int j = 0; j < first.Length; j++)
+					Assert.Equal(first[j].Y, ((PointF[])chart.Coordinates[i])[j].Y);
+			for (int i = 0; i < chart.Coordinates2.Count; i++)
+			{
+				PointF[] coords = (PointF[])chart.Coordinates[Math.Min(i, chart.Coordinates.Count - 1)];
+				PointF[] coords2 = (PointF[])chart.Coordinates2[i];
+				for (int j = 0; j < coords2.Length; j++)
+					Assert.Equal(coords[Math.Min(j, coords.Length - 1)].X, coords2[j].X);
+			}
+		}
 	}
 }

@@ -808,10 +808,7 @@ namespace MindFusion.MasterChart
 				maxLabelSize = calculateLongestTextSize(AxisType.Y2Axis, labels);
 				maxLabelSize.Width += chart.Y2AxisSettings.LabelSpan;
 
-				// The loop runs over labels, not points. A Y2 series only gets positions for as
-				// many points as it has labels, and the remaining points keep their earlier
-				// coordinates.
-				for(int j=0; j<labels.Count; j++)
+				for(int j=0; j<coords2.Length; j++)
 				{
 					double nmbr = 0;
 					if(j < nmbrs.Count)
@@ -971,9 +968,7 @@ namespace MindFusion.MasterChart
 				if(brushCounter >= chart.ChartBrushes.Count)
                     brushCounter = 0;
 
-				// The loop runs over data values, so a series gets only as many positioned points
-				// as it has Y values.
-				for(int j=0; j<nmbrs.Count; j++)
+				for(int j=0; j<coords.Length; j++)
 				{
 					nmbr = 0;
 					if(j < nmbrs.Count)
@@ -1039,10 +1034,10 @@ namespace MindFusion.MasterChart
 				else if(chart.Coordinates.Count > 0)
 					coords = (System.Drawing.PointF[]) chart.Coordinates[chart.Coordinates.Count - 1];
 
-				if(brushCounter >= chart.ChartBrushes.Count)
+				if(brushCounter >= chart.Y2ChartBrushes.Count)
                     brushCounter = 0;
 
-				for(int j=0; j<yes.Count; j++)
+				for(int j=0; j<coords2.Length; j++)
 				{
 					nmbr = 0;
 					if(j < yes.Count)
@@ -1056,7 +1051,7 @@ namespace MindFusion.MasterChart
 					else
 						xVal = coords[coords.Length - 1].X;
 
-					if(brushCounter >= chart.ChartBrushes.Count)
+					if(brushCounter >= chart.Y2ChartBrushes.Count)
 						brushCounter = 0;
 
 					for(int k=0; k<chart.Y2AxisData.Count; k++)
@@ -1065,7 +1060,7 @@ namespace MindFusion.MasterChart
 						if(ad.Number == nmbr && !ad.Considered)
 						{
 							ad.Text = "";
-							ad.AxisDataBrush = chart.ChartBrushes[brushCounter];
+							ad.AxisDataBrush = chart.Y2ChartBrushes[brushCounter];
 							ad.Considered = true;
 							
 							newXAxisData.Add(ad);
@@ -1558,22 +1553,18 @@ namespace MindFusion.MasterChart
 			{
 				nmbrs = new ArrayList(1);
 				secondaryNmbrs = false;
-				// When the series index is past the end of YData, nmbrs is a new empty list, so
-				// the borrowed-data branch is not taken here.
 				if(i < chart.YData.Count)
 					nmbrs = (ArrayList) chart.YData[i];
-				else if(nmbrs.Count > 0)
+				else if(chart.YData.Count > 0)
 				{
 					nmbrs = (ArrayList) chart.YData[chart.YData.Count - 1];
 					secondaryNmbrs = true;
 				}
 
 				dtimes = new ArrayList(1);
-				// The same applies to dates: past the end of yDateTime, dtimes is new and empty,
-				// so the branch does not run.
 				if(i < chart.yDateTime.Count)
 					dtimes = (ArrayList) chart.yDateTime[i];
-				else if(dtimes.Count > 0)
+				else if(chart.yDateTime.Count > 0)
 					dtimes = (ArrayList) chart.yDateTime[chart.yDateTime.Count - 1];
 
 				coords = (System.Drawing.PointF[]) chart.Coordinates[i];
@@ -1741,10 +1732,12 @@ namespace MindFusion.MasterChart
 							ad.Considered = true;
 							newXAxisData.Add(ad);
 							coords2[j].Y = ad.Coordinate.Y;
-							// The X value here is read directly from the primary series at the
-							// same index. The primary array therefore must be at least as long as
-							// this Y2 series.
-							coords2[j].X = coords[j].X;
+							// The X value is read from the primary series at the same index; past
+							// its end the last primary X is used.
+							if(j < coords.Length)
+								coords2[j].X = coords[j].X;
+							else
+								coords2[j].X = coords[coords.Length - 1].X;
 							break;
 						}
 					}
