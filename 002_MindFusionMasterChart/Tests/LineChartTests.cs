@@ -139,11 +139,16 @@ namespace MindFusion.MasterChart.Tests
 			chart.XData = new double[][] { new double[] { 1, 2, 3 } };
 			chart.YData = new double[][] { new double[] { 10, 70, 30 }, new double[] { 20, 40, 50 } };
 			chart.YAxisSettings.MaxValue = 60;
+			chart.Y2Data = new double[][] { new double[] { 5, 6, 70 } };
+			chart.Y2AxisSettings.MaxValue = 10;
 			Draw(chart);
 
 			PointF[] a = LineAt(chart, 0).coords, b = LineAt(chart, 1).coords;
 			Assert.Equal(2, a.Length);
 			Assert.Equal(3, b.Length);
+			// the Y2 series loses the point of the category left out and its own point outside
+			// the Y2 range
+			Assert.Single(LineAt(chart, 2).coords);
 			Assert.Equal(b[0].X, a[0].X);
 			Assert.Equal(b[2].X, a[1].X);
 		}

@@ -2025,6 +2025,8 @@ namespace MindFusion.MasterChart
 				lineSpaceCalculator.completeAndParseHorData();
 			else
 				lineSpaceCalculator.completeAndParseVertData();
+			if (y2Data.Count > 0)
+				lineSpaceCalculator.completeAndParseY2Data();
 
 			// set the date time values in the chartMeasurer and display the chart:
 			if (xAxisSettings.AxisLabelType == AxisLabelType.DateTime || yAxisSettings.AxisLabelType == AxisLabelType.DateTime
