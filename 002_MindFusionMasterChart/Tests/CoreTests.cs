@@ -298,5 +298,31 @@ namespace MindFusion.MasterChart.Tests
 			Assert.Single(chart.legends);
 			Assert.Single(chart.summaryValuesHolder);
 		}
+
+		// The Y caption left of a Y axis that stands inside a short X axis gets just the space it
+		// lacks: it is neither cut at the left edge nor pushed far from it.
+		[Theory]
+		[InlineData(AxisLabelPosition.End, new double[] { -4, 3 }, new double[] { -5, 5 })]
+		[InlineData(AxisLabelPosition.End, new double[] { -4, 3 }, new double[] { -5, -2 })]
+		[InlineData(AxisLabelPosition.Begin, new double[] { -4, 3 }, new double[] { -5, 5 })]
+		[InlineData(AxisLabelPosition.Center, new double[] { -4, -3 }, new double[] { -5, 5 })]
+		public void YCaptionFitsAtTheLeftEdge(AxisLabelPosition position, double[] x, double[] y)
+		{
+			LineChart chart = NewLineChart(x, y);
+			chart.XAxisSettings.AxisLength = 20;
+			chart.YAxisSettings.AxisLabel = "Caption";
+			chart.YAxisSettings.LabelPosition = position;
+			// A centred caption is then drawn letter by letter.
+			chart.YAxisSettings.LabelOrientation = AxisLabelOrientation.InColumn;
+			Bitmap bmp = Draw(chart);
+
+			// The leftmost column with dark text is about the 10 pixel border.
+			int left = -1;
+			for (int column = 0; left < 0; column++)
+				for (int row = 0; row < bmp.Height; row++)
+					if (bmp.GetPixel(column, row).GetBrightness() < 0.5)
+						left = column;
+			Assert.InRange(left, 5, 15);
+		}
 	}
 }

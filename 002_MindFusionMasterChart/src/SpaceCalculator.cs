@@ -1033,7 +1033,7 @@ namespace MindFusion.MasterChart
 						float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
 						if ( chart.yExplLabelsSize.Width > axisFreeSpaceTop )
 							space = chart.yExplLabelsSize.Width - axisFreeSpaceTop;
-						if ( chart.yExplLabelsSize.Width > chart.YDataSize.Width )
+						if ( chart.YDataSize.Width > chart.yExplLabelsSize.Width )
 							space = chart.YDataSize.Width - axisFreeSpaceTop;
 					}
 				}
@@ -1094,7 +1094,7 @@ namespace MindFusion.MasterChart
 				}
 				else if ( chart.xDataType == DataType.Negative && chart.yDataType == DataType.Mixed )
 				{
-					if ( chart.xAxisLengthCalc > size.Width )
+					if ( size.Width > chart.xAxisLengthCalc )
 						space = size.Width - chart.xAxisLengthCalc;
 					if ( size.Height > chart.yAxisLengthCalc )
 					{
@@ -1236,14 +1236,14 @@ namespace MindFusion.MasterChart
 						bottom = chart.yExplLabelsSize.Height;
 						float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
 						if ( chart.yExplLabelsSize.Width > axisFreeSpaceHorizontal )
-							space = axisFreeSpaceHorizontal - chart.yExplLabelsSize.Width;
+							space = chart.yExplLabelsSize.Width - axisFreeSpaceHorizontal;
 						if ( chart.YDataSize.Width - axisFreeSpaceHorizontal > space )
 							space = chart.YDataSize.Width - axisFreeSpaceHorizontal;
 					}
 					else
 					{
 						bottom = chart.yExplLabelsSize.Height;
-						float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.Y;
+						float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
 						if ( chart.yExplLabelsSize.Width > axisFreeSpaceHorizontal )
 							space = chart.yExplLabelsSize.Width - axisFreeSpaceHorizontal;
 						if ( chart.YDataSize.Width - axisFreeSpaceHorizontal > space )
@@ -1474,6 +1474,7 @@ namespace MindFusion.MasterChart
 			
 			// Restore the real graphics
 			g.Dispose();
+			bmp.Dispose();
 			chart.ChartGraphics = cleanGraphics;
 
 			// Recalculation of the chart size
