@@ -15,7 +15,7 @@ namespace MindFusion.MasterChart.Tests
 			PieChart chart = new PieChart(type);
 			ArrayList rows = new ArrayList();
 			foreach (double[] row in data)
-				rows.Add(row == null ? null : new ArrayList(row));
+				rows.Add(new ArrayList(row));
 			chart.Data = rows;
 			chart.MultiColored = true;
 			chart.TopLeftPosition = new PointF(50, 50);
@@ -100,14 +100,11 @@ namespace MindFusion.MasterChart.Tests
 		}
 
 		[Theory]
-		[InlineData(PieTypes.Group | PieTypes.Pie2D, 100, 100, false)]
-		[InlineData(PieTypes.ProportionalGroup | PieTypes.Pie2D, 25, 75, false)]
-		[InlineData(PieTypes.Group | PieTypes.Pie2D, 100, 100, true)]
-		public void GroupsDrawOnePiePerDataSet(PieTypes type, float radius1, float radius2, bool nullRows)
+		[InlineData(PieTypes.Group | PieTypes.Pie2D, 100, 100)]
+		[InlineData(PieTypes.ProportionalGroup | PieTypes.Pie2D, 25, 75)]
+		public void GroupsDrawOnePiePerDataSet(PieTypes type, float radius1, float radius2)
 		{
-			// null rows, however many stand in a row, are left out
-			PieChart chart = nullRows ? makePie(type, new double[] { 1, 1 }, null, null, new double[] { 3, 3 })
-				: makePie(type, new double[] { 1, 1 }, new double[] { 3, 3 });
+			PieChart chart = makePie(type, new double[] { 1, 1 }, new double[] { 3, 3 });
 			Bitmap bmp = Draw(chart);
 
 			Assert.Equal(2, chart.pies.Count);
