@@ -1,6 +1,3 @@
-Imports ReportGuru_v1._0
-Imports Xunit
-
 Public Class DataSet1Tests
 
     Public Shared ReadOnly StringColumns As String() =

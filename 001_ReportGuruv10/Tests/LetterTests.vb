@@ -1,8 +1,3 @@
-Imports System.Windows.Forms
-Imports CrystalDecisions.Windows.Forms
-Imports ReportGuru_v1._0
-Imports Xunit
-
 Public Class LetterTests
 
     <Fact>

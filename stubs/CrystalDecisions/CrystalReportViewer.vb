@@ -1,6 +1,5 @@
 ' A stand-in for the report viewer: it loads no report and opens no database. RefreshReport shows
 ' the report file and the log-on it was given, and an Export button only when ShowExportButton is set.
-Imports System.Windows.Forms
 
 Namespace CrystalDecisions.Windows.Forms
 
