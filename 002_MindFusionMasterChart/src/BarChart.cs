@@ -2210,7 +2210,7 @@ namespace MindFusion.MasterChart
 			}
 		}
 
-		private void CompleteAndParseY2Dataa()
+		private void CompleteAndParseY2DataAndCoordinates()
 		{
 			// remove all elements with null set.
 			int i;

@@ -648,7 +648,7 @@ namespace MindFusion.MasterChart
 		/// <summary>
 		/// Calculates the bar width and the distance between the bars.
 		/// </summary>
-		internal void CalculateBarWidthAndDistancee()
+		internal void CalculateBarWidthAndDistance()
 		{
 			// Works out the space per bar (axis length / number of bars) and fills in whichever of
 			// bar width and gap is still zero. If both are already set, nothing changes.

@@ -3389,11 +3389,11 @@ namespace MindFusion.MasterChart
 			xData.Add(xVal);
 			ArrayList yVal = new ArrayList(5);
 			
-			foreach(double iter1 in xVal)
+			foreach(double xValue in xVal)
 			{ 
 				// x is passed to the function as a float and the result is stored as a double, to
 				// match the boxed doubles read by the rest of the chart.
-				yVal.Add((double)CalculateFunction((float)iter1, args));
+				yVal.Add((double)CalculateFunction((float)xValue, args));
 			}
 			this.yData.Add(yVal);
 		}

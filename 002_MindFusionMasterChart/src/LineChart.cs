@@ -958,13 +958,13 @@ namespace MindFusion.MasterChart
 			if ((lineType & LineTypes.Stacked3DArea) > 0)
 			{	
 				if (leftSides.Count > 0)
-					drawVert3DAxiss(true, true, 0);
+					drawVertChart3DAxes(true, true, 0);
 					
 				for (int i = 0; i < leftSides.Count; i++)
 					drawVertAreaShadow((ArrayList)leftSides[i], i);
 
 				if (leftSides.Count > 0)
-					drawVert3DAxiss(true, false, 0);
+					drawVertChart3DAxes(true, false, 0);
 			}
 
 			for (int i = 0; i < leftSides.Count; i++)
@@ -973,9 +973,9 @@ namespace MindFusion.MasterChart
 				// the first series draws the axis, and Stacked3DArea draws it once before the
 				// loop.
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawVert3DAxiss(true, true, i);
+					drawVertChart3DAxes(true, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawVert3DAxiss(true, true, i);
+					drawVertChart3DAxes(true, true, i);
 
 				if (((ArrayList)leftSides[i]).Count > 0)
 				{
@@ -996,9 +996,9 @@ namespace MindFusion.MasterChart
 				}
 
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawVert3DAxiss(true, false, i);
+					drawVertChart3DAxes(true, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawVert3DAxiss(true, false, i);
+					drawVertChart3DAxes(true, false, i);
 			}
 
 			// determines, and selects the right side parts of the chart and stores them
@@ -1020,21 +1020,21 @@ namespace MindFusion.MasterChart
 			if ((lineType & LineTypes.Stacked3DArea) > 0)
 			{	
 				if (leftSides.Count > 0)
-					drawVert3DAxiss(false, true, 0);
+					drawVertChart3DAxes(false, true, 0);
 
 				for (int i = 0; i < leftSides.Count; i++)
 					drawVertAreaShadow((ArrayList)leftSides[i], i);
 
 				if (leftSides.Count > 0)
-					drawVert3DAxiss(false, false, 0);
+					drawVertChart3DAxes(false, false, 0);
 			}
 
 			for (int i = 0; i < leftSides.Count; i++)
 			{
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawVert3DAxiss(false, true, i);
+					drawVertChart3DAxes(false, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawVert3DAxiss(false, true, i);
+					drawVertChart3DAxes(false, true, i);
 
 				if (((ArrayList)leftSides[i]).Count > 0)
 				{
@@ -1055,9 +1055,9 @@ namespace MindFusion.MasterChart
 				}			
 
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawVert3DAxiss(false, false, i);
+					drawVertChart3DAxes(false, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawVert3DAxiss(false, false, i);
+					drawVertChart3DAxes(false, false, i);
 			}
 		}
 
@@ -1095,21 +1095,21 @@ namespace MindFusion.MasterChart
 			if ((lineType & LineTypes.Stacked3DArea) > 0)
 			{
 				if (bottomSides.Count > 0)
-					drawHor3DAxiss(true, true, 0);
+					drawHorChart3DAxes(true, true, 0);
 
 				for (int i = 0; i < bottomSides.Count; i++)			
 					drawHorAreaShadow((ArrayList)bottomSides[i], i);
 
 				if (bottomSides.Count > 0)
-					drawHor3DAxiss(true, false, 0);
+					drawHorChart3DAxes(true, false, 0);
 			}
 
 			for (int i = 0; i < bottomSides.Count; i++)
 			{
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawHor3DAxiss(true, true, i);
+					drawHorChart3DAxes(true, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawHor3DAxiss(true, true, i);
+					drawHorChart3DAxes(true, true, i);
 
 				if (((ArrayList)bottomSides[i]).Count > 0)
 				{
@@ -1130,9 +1130,9 @@ namespace MindFusion.MasterChart
 				}
 
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawHor3DAxiss(true, false, i);
+					drawHorChart3DAxes(true, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawHor3DAxiss(true, false, i);
+					drawHorChart3DAxes(true, false, i);
 			}
 						
 			// determines, and selects the top side parts of the chart and stores them
@@ -1154,21 +1154,21 @@ namespace MindFusion.MasterChart
 			if ((lineType & LineTypes.Stacked3DArea) > 0)
 			{
 				if (bottomSides.Count > 0)
-					drawHor3DAxiss(false, true, 0);
+					drawHorChart3DAxes(false, true, 0);
 
 				for (int i = 0; i < bottomSides.Count; i++)			
 					drawHorAreaShadow((ArrayList)bottomSides[i], i);
 
 				if (bottomSides.Count > 0)
-					drawHor3DAxiss(false, false, 0);
+					drawHorChart3DAxes(false, false, 0);
 			}
 
 			for (int i = 0; i < bottomSides.Count; i++)
 			{
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawHor3DAxiss(false, true, i);
+					drawHorChart3DAxes(false, true, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawHor3DAxiss(false, true, i);
+					drawHorChart3DAxes(false, true, i);
 
 				if (((ArrayList)bottomSides[i]).Count > 0)
 				{
@@ -1189,9 +1189,9 @@ namespace MindFusion.MasterChart
 				}
 
 				if ((lineType & LineTypes.Area3D) > 0 && depth3D > 0)
-					drawHor3DAxiss(false, false, i);
+					drawHorChart3DAxes(false, false, i);
 				else if (i == 0 && depth3D > 0 && ((lineType & LineTypes.Stacked3DArea) == 0))
-					drawHor3DAxiss(false, false, i);
+					drawHorChart3DAxes(false, false, i);
 			}
 		}
 
@@ -1209,7 +1209,7 @@ namespace MindFusion.MasterChart
 		/// <param name="index">
 		/// Used only in the Stacked3DArea chart-type.
 		/// </param>
-		private void drawHor3DAxiss(bool bottomPart, bool beforeDrawing, int index)
+		private void drawHorChart3DAxes(bool bottomPart, bool beforeDrawing, int index)
 		{
 			// bottom part & before chart drawing
 			if (bottomPart && beforeDrawing)
@@ -1240,7 +1240,7 @@ namespace MindFusion.MasterChart
 				}
 
 				if (Y2Data.Count > 0)
-					drawVertical3DAxes2(true, index);
+					drawVertical3DAxesY2(true, index);
 			}
 				// top part & before chart drawing
 			else if (!bottomPart && beforeDrawing)
@@ -1265,7 +1265,7 @@ namespace MindFusion.MasterChart
 					drawVertical3DAxes(false, index);
 
 				if (Y2Data.Count > 0)
-					drawVertical3DAxes2(false, index);			
+					drawVertical3DAxesY2(false, index);			
 			}
 		}
 
@@ -1283,7 +1283,7 @@ namespace MindFusion.MasterChart
 		/// <param name="index">
 		/// Used only in the 3DStackedArea chart types.
 		/// </param>
-		private void drawVert3DAxiss(bool leftPart, bool beforeDrawing, int index)
+		private void drawVertChart3DAxes(bool leftPart, bool beforeDrawing, int index)
 		{
 			// left part & before chart drawing
 			if (leftPart && beforeDrawing)
@@ -1303,13 +1303,13 @@ namespace MindFusion.MasterChart
 					{
 						drawVertical3DAxes(true, index);
 						if (Y2Data.Count > 0)
-							drawVertical3DAxes2(true, index);
+							drawVertical3DAxesY2(true, index);
 					}
 					else if (yDataType == DataType.Positive)
 					{
 						drawVertical3DAxes(false, index);
 						if (Y2Data.Count > 0)
-							drawVertical3DAxes2(false, index);
+							drawVertical3DAxesY2(false, index);
 					}
 					else
 					{
@@ -1317,8 +1317,8 @@ namespace MindFusion.MasterChart
 						drawVertical3DAxes(false, index);
 						if (Y2Data.Count > 0)
 						{
-							drawVertical3DAxes2(true, index);
-							drawVertical3DAxes2(false, index);
+							drawVertical3DAxesY2(true, index);
+							drawVertical3DAxesY2(false, index);
 						}
 					}
 				}					
@@ -1333,13 +1333,13 @@ namespace MindFusion.MasterChart
 				{
 					drawVertical3DAxes(true, index);
 					if (Y2Data.Count > 0)
-						drawVertical3DAxes2(true, index);
+						drawVertical3DAxesY2(true, index);
 				}	
 				else if (yDataType == DataType.Positive)
 				{
 					drawVertical3DAxes(false, index);
 					if (Y2Data.Count > 0)
-						drawVertical3DAxes2(false, index);
+						drawVertical3DAxesY2(false, index);
 				}	
 				else
 				{
@@ -1347,8 +1347,8 @@ namespace MindFusion.MasterChart
 					drawVertical3DAxes(false, index);
 					if (Y2Data.Count > 0)
 					{
-						drawVertical3DAxes2(true, index);
-						drawVertical3DAxes2(false, index);
+						drawVertical3DAxesY2(true, index);
+						drawVertical3DAxesY2(false, index);
 					}
 				}
 			}
@@ -1392,14 +1392,14 @@ namespace MindFusion.MasterChart
 		/// Draws the depth of the Y2 axis below the X axis (bottomPart) or above it, then the grid
 		/// lines on it.
 		/// </summary>
-		private void drawVertical3DAxes2(bool bottomPart, int index)
+		private void drawVertical3DAxesY2(bool bottomPart, int index)
 		{
 			if (bottomPart)
 				drawAxisSlab(new PointF(Y2Axis_StartCoord.X, zeroCoord.Y), new PointF(Y2Axis_StartCoord.X, Y2Axis_StartCoord.Y + yAxisLengthCalc), index);
 			else
 				drawAxisSlab(new PointF(Y2Axis_StartCoord.X, Y2Axis_StartCoord.Y), new PointF(Y2Axis_StartCoord.X, zeroCoord.Y), index);
 
-			drawVerticalGridAxis2(bottomPart, index);
+			drawVerticalGridAxisY2(bottomPart, index);
 		}
 
 		/// <summary>
@@ -1614,7 +1614,7 @@ namespace MindFusion.MasterChart
 			pen.Dispose();
 		}
 
-		private void drawVerticalGridAxis2(bool bottomPart, int areaIndex)
+		private void drawVerticalGridAxisY2(bool bottomPart, int areaIndex)
 		{
 			float speed = (float)Math.Sin(45 * Math.PI/180);			
 

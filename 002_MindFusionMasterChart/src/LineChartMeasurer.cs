@@ -134,7 +134,7 @@ namespace MindFusion.MasterChart
 		/// Depth3D = 20 and three lines, the first moves 20 right and about 14.1 up. The coords
 		/// arrays are changed in place, so calling this twice doubles the offset.
 		/// </summary>
-		internal void prepareCascadingAreass()
+		internal void prepareCascadingAreas()
 		{
 			Line l;
 			float sinAlfa = (float)Math.Sin(0.25*Math.PI);

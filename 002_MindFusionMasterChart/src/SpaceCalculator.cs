@@ -56,7 +56,7 @@ namespace MindFusion.MasterChart
 		/// Calculates the actual space for the chart's labels
 		/// depending on the signs of the chart's data.
 		/// </summary>
-		internal void calculateChartLabelsSpacee( ref float leftSpace,
+		internal void calculateChartLabelsSpaceByDataSign( ref float leftSpace,
 			ref float topSpace, ref float rightSpace, ref float bottomSpace )
 		{
 			// Calculations for positive x and y values
@@ -1395,7 +1395,7 @@ namespace MindFusion.MasterChart
 			chart.yExplLabelsSize = chart.chartMeasurer.CalculateAxisLabelAndDivisionTextsSpace( AxisType.YAxis );
 			chart.y2ExplLabelsSize = chart.chartMeasurer.CalculateAxisLabelAndDivisionTextsSpace( AxisType.Y2Axis );
 
-			calculateChartLabelsSpacee( ref leftSpace, ref topSpace,
+			calculateChartLabelsSpaceByDataSign( ref leftSpace, ref topSpace,
 				ref rightSpace, ref bottomSpace );
 
 			// The top left corner of the plot goes where addLabelsAndAxesSize puts it, after the
