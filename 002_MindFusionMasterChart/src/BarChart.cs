@@ -1151,17 +1151,17 @@ namespace MindFusion.MasterChart
 				bottom = (PointF)bar.tops[index];
 				float sinus = (float)Math.Sin(Math.PI / 4);
 
-				// temp counts the bars behind this one in the Summary3D row, so the last index
-				// gets no shift. Example: with 3 tops and depth3D 10, index 0 moves by 10 in X and
-				// about 7.07 up in Y.
-				int temp = bar.tops.Count - 1 - index;
+				// barsBehind counts the bars behind this one in the Summary3D row, so the last
+				// index gets no shift. Example: with 3 tops and depth3D 10, index 0 moves by 10 in
+				// X and about 7.07 up in Y.
+				int barsBehind = bar.tops.Count - 1 - index;
 
 				bottom = (PointF)bar.tops[index];
-				bottom.X += temp * this.depth3D/2;
-				p.X += temp * this.depth3D/2;
+				bottom.X += barsBehind * this.depth3D/2;
+				p.X += barsBehind * this.depth3D/2;
                 
-				bottom.Y -= temp * sinus * this.depth3D/2;
-				p.Y -= temp * sinus * this.depth3D/2;
+				bottom.Y -= barsBehind * sinus * this.depth3D/2;
+				p.Y -= barsBehind * sinus * this.depth3D/2;
 
                 // The brush is created again because the rectangle has moved. A gradient must span
                 // the shifted rectangle, not the original one.
@@ -1451,15 +1451,15 @@ namespace MindFusion.MasterChart
 			{
 				float sinus = (float)Math.Sin(Math.PI / 4);
 
-				// temp counts the bars behind this one in the Summary3D row, so the last index
-				// gets no shift. Example: with 3 tops and depth3D 10, index 0 moves by 10 in X and
-				// about 7.07 up in Y.
-				int temp = bar.tops.Count - 1 - index;
+				// barsBehind counts the bars behind this one in the Summary3D row, so the last
+				// index gets no shift. Example: with 3 tops and depth3D 10, index 0 moves by 10 in
+				// X and about 7.07 up in Y.
+				int barsBehind = bar.tops.Count - 1 - index;
 				top = (PointF)bar.tops[index];
-				top.X += temp * this.depth3D/2;
-				p.X += temp * this.depth3D/2;
-				top.Y -= temp * sinus * this.depth3D/2;
-				p.Y -= temp * sinus * this.depth3D/2;
+				top.X += barsBehind * this.depth3D/2;
+				p.X += barsBehind * this.depth3D/2;
+				top.Y -= barsBehind * sinus * this.depth3D/2;
+				p.Y -= barsBehind * sinus * this.depth3D/2;
 
                 newDrawBrush.Dispose();
                 newDrawBrush = drawBrush.CreateGdiBrush(new RectangleF(p.X, p.Y, bar.width, barLength));

@@ -116,20 +116,20 @@ namespace MindFusion.MasterChart
 			AxisData d2 = new AxisData();
 
 			// Selection sort into ascending coordinate order: by X for horizontal charts, by Y for
-			// vertical ones. The variable named max actually tracks the smallest coordinate.
+			// vertical ones.
 			for(int i = 0; i < chart.summaryValuesHolder.Count; i++)
 			{
-				int max = i;
+				int min = i;
 				for(int j = i + 1; j < chart.summaryValuesHolder.Count; j++)
 				{
 					d2 = (AxisData)chart.summaryValuesHolder[j];
-					AxisData d1 = (AxisData)chart.summaryValuesHolder[max];
+					AxisData d1 = (AxisData)chart.summaryValuesHolder[min];
                     if ( ( chart.Horizontal && d2.Coordinate.X < d1.Coordinate.X ) ||
                          (!chart.Horizontal && d2.Coordinate.Y < d1.Coordinate.Y ))
-						max = j;
+						min = j;
 				}
-				t = (AxisData)chart.summaryValuesHolder[max];
-				chart.summaryValuesHolder[max] = chart.summaryValuesHolder[i];
+				t = (AxisData)chart.summaryValuesHolder[min];
+				chart.summaryValuesHolder[min] = chart.summaryValuesHolder[i];
 				chart.summaryValuesHolder[i] = t;
 			}
 		}

@@ -409,7 +409,7 @@ namespace MindFusion.MasterChart
 			AxisData ad;
 			int brushCounter = 0;
 			ArrayList yes = new ArrayList(1);
-			ArrayList newXAxisData = new ArrayList(chart.Y2AxisData.Count);
+			ArrayList newY2AxisData = new ArrayList(chart.Y2AxisData.Count);
 
 			for(int b=0; b<chart.Y2Axis_AxisData.Count; b++)
 			{
@@ -460,7 +460,7 @@ namespace MindFusion.MasterChart
 						{
 							ad.Considered = true;
 							ad.AxisDataBrush = chart.Y2ChartBrushes[brushCounter];
-							newXAxisData.Add(ad);
+							newY2AxisData.Add(ad);
 							coords[j].Y = ad.Coordinate.Y;
 							coords[j].X = xVal;
 							break;
@@ -480,7 +480,7 @@ namespace MindFusion.MasterChart
 				chart.Coordinates2[i] = coords;
 			}
 
-			chart.Y2AxisData = newXAxisData;
+			chart.Y2AxisData = newY2AxisData;
 		}
 
 		/// <summary>
@@ -492,7 +492,7 @@ namespace MindFusion.MasterChart
 			AxisData ad;
 			int brushCounter = 0;
 			ArrayList yes = new ArrayList(1);
-			ArrayList newXAxisData = new ArrayList(chart.YAxisData.Count);
+			ArrayList newYAxisData = new ArrayList(chart.YAxisData.Count);
 
 			for(int b=0; b<chart.YAxis_AxisData.Count; b++)
 			{
@@ -533,7 +533,7 @@ namespace MindFusion.MasterChart
 						{
 							ad.Considered = true;
 							ad.AxisDataBrush = chart.ChartBrushes[brushCounter];
-							newXAxisData.Add(ad);
+							newYAxisData.Add(ad);
 							coords[j].Y = ad.Coordinate.Y;
 							break;
 						}
@@ -551,7 +551,7 @@ namespace MindFusion.MasterChart
 				chart.Coordinates[i] = coords;
 			}
 
-			chart.YAxisData = newXAxisData;
+			chart.YAxisData = newYAxisData;
 		}	
 	
 
@@ -673,7 +673,7 @@ namespace MindFusion.MasterChart
 			int brushCounter = 0;
 
 			AxisData ad;
-			ArrayList newXAxisData = new ArrayList(chart.YAxisData.Count );
+			ArrayList newYAxisData = new ArrayList(chart.YAxisData.Count );
 
 			
 			for(int i=0; i<chart.Coordinates.Count; i++)
@@ -723,7 +723,7 @@ namespace MindFusion.MasterChart
 							ad.Coordinate.X -= summarySize.Width;
 							ad.AxisDataBrush = chart.ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newYAxisData.Add(ad);
 							coords[j].Y = ad.Coordinate.Y;
 							break;
 						}
@@ -749,7 +749,7 @@ namespace MindFusion.MasterChart
 						summarySize.Width = maxLabelSize.Width;
 				}
 			}
-			chart.YAxisData = newXAxisData;
+			chart.YAxisData = newYAxisData;
 			chart.YDataSize.Width = summarySize.Width;
 
 			if(chart.ChartType == ChartTypes.Bar)
@@ -779,7 +779,7 @@ namespace MindFusion.MasterChart
 			int brushCounter = 0;
 
 			AxisData ad;
-			ArrayList newXAxisData = new ArrayList(chart.Y2AxisData.Count);
+			ArrayList newY2AxisData = new ArrayList(chart.Y2AxisData.Count);
 
 			for(int i=0; i<chart.Coordinates2.Count; i++)
 			{
@@ -838,7 +838,7 @@ namespace MindFusion.MasterChart
 							ad.Coordinate.X += summarySize.Width;
 							ad.AxisDataBrush = chart.Y2ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newY2AxisData.Add(ad);
 							coords2[j].Y = ad.Coordinate.Y;
 							coords2[j].X = xVal;
 							break;
@@ -865,7 +865,7 @@ namespace MindFusion.MasterChart
 						summarySize.Width = maxLabelSize.Width;
 				}
 			}
-			chart.Y2AxisData = newXAxisData;
+			chart.Y2AxisData = newY2AxisData;
 			chart.Y2DataSize.Width = summarySize.Width;
 
 			if(chart.ChartType == ChartTypes.Bar)
@@ -951,7 +951,7 @@ namespace MindFusion.MasterChart
 		private void prepareYEmptyData()
 		{
 			AxisData ad;
-			ArrayList newXAxisData = new ArrayList(chart.YAxisData.Count);
+			ArrayList newYAxisData = new ArrayList(chart.YAxisData.Count);
 			double nmbr;
 			int brushCounter = 0;
 
@@ -987,7 +987,7 @@ namespace MindFusion.MasterChart
 							ad.Text = "";
 							ad.AxisDataBrush = chart.ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newYAxisData.Add(ad);
 							coords[j].Y = ad.Coordinate.Y;
 							break;
 						}
@@ -1006,7 +1006,7 @@ namespace MindFusion.MasterChart
 
 				chart.Coordinates[i] = coords;
 			}
-			chart.YAxisData = newXAxisData;
+			chart.YAxisData = newYAxisData;
         }
 		
 		/// <summary>
@@ -1015,7 +1015,7 @@ namespace MindFusion.MasterChart
 		private void prepareY2EmptyData()
 		{
 			AxisData ad;
-			ArrayList newXAxisData = new ArrayList(chart.Y2AxisData.Count);
+			ArrayList newY2AxisData = new ArrayList(chart.Y2AxisData.Count);
 			double nmbr;
 			int brushCounter = 0;
 
@@ -1063,7 +1063,7 @@ namespace MindFusion.MasterChart
 							ad.AxisDataBrush = chart.Y2ChartBrushes[brushCounter];
 							ad.Considered = true;
 							
-							newXAxisData.Add(ad);
+							newY2AxisData.Add(ad);
 							coords2[j].Y = ad.Coordinate.Y;
 							coords2[j].X = xVal;
 							break;
@@ -1082,7 +1082,7 @@ namespace MindFusion.MasterChart
 				}
 					chart.Coordinates2[i] = coords2;
 				}
-			chart.Y2AxisData = newXAxisData;
+			chart.Y2AxisData = newY2AxisData;
 		}
 
 		/// <summary>
@@ -1202,7 +1202,7 @@ namespace MindFusion.MasterChart
 			SizeF maxLabelSize = new SizeF(0f, 0f);
 			SizeF summarySize = new SizeF(0f, 0f);
 
-			ArrayList newXAxisData = new ArrayList(chart.YAxisData.Count);
+			ArrayList newYAxisData = new ArrayList(chart.YAxisData.Count);
 
 			AxisData ad;
 			double nmbr;
@@ -1261,7 +1261,7 @@ namespace MindFusion.MasterChart
 							ad.Coordinate.X -= summarySize.Width;
 							ad.AxisDataBrush = chart.ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newYAxisData.Add(ad);
 							coords[j].Y = ad.Coordinate.Y;
 							break;
 						}
@@ -1289,7 +1289,7 @@ namespace MindFusion.MasterChart
 						summarySize.Width = maxLabelSize.Width;
 				}
 			}
-			chart.YAxisData = newXAxisData;
+			chart.YAxisData = newYAxisData;
 			chart.YDataSize.Width = summarySize.Width;
 
 			// Summary width is added to the Y band only when the summary is not on the X axis.
@@ -1307,7 +1307,7 @@ namespace MindFusion.MasterChart
 		{
 			SizeF maxLabelSize = new SizeF(0f, 0f);
 			SizeF summarySize = new SizeF(0f, 0f);
-			ArrayList newXAxisData = new ArrayList(chart.Y2AxisData.Count);
+			ArrayList newY2AxisData = new ArrayList(chart.Y2AxisData.Count);
 
 			AxisData ad;
 			double nmbr;
@@ -1377,7 +1377,7 @@ namespace MindFusion.MasterChart
 							ad.Coordinate.X += summarySize.Width;
 							ad.AxisDataBrush = chart.Y2ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newY2AxisData.Add(ad);
 							coords2[j].Y = ad.Coordinate.Y;
 							coords2[j].X = xVal;
 							break;
@@ -1406,7 +1406,7 @@ namespace MindFusion.MasterChart
 						summarySize.Width = maxLabelSize.Width;
 				}
 			}
-			chart.Y2AxisData = newXAxisData;
+			chart.Y2AxisData = newY2AxisData;
 			chart.Y2DataSize.Width = summarySize.Width;
 		}
 
@@ -1538,7 +1538,7 @@ namespace MindFusion.MasterChart
 			SizeF maxLabelSize = new SizeF(0f, 0f);
 			SizeF summarySize = new SizeF(0f, 0f);
 
-			ArrayList newXAxisData = new ArrayList(chart.YAxisData.Count);
+			ArrayList newYAxisData = new ArrayList(chart.YAxisData.Count);
 
 			AxisData ad;
 			double nmbr;
@@ -1611,7 +1611,7 @@ namespace MindFusion.MasterChart
 							ad.Coordinate.X -= summarySize.Width;
 							ad.AxisDataBrush = chart.ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newYAxisData.Add(ad);
 							coords[j].Y = ad.Coordinate.Y;
 							break;
 						}
@@ -1639,7 +1639,7 @@ namespace MindFusion.MasterChart
 						summarySize.Width = maxLabelSize.Width;
 				}
 			}
-			chart.YAxisData = newXAxisData;
+			chart.YAxisData = newYAxisData;
 			chart.YDataSize.Width = summarySize.Width;
 
 			if(!chart.SummarizeXData)
@@ -1655,7 +1655,7 @@ namespace MindFusion.MasterChart
 		{
 			SizeF maxLabelSize = new SizeF(0f, 0f);
 			SizeF summarySize = new SizeF(0f, 0f);
-			ArrayList newXAxisData = new ArrayList(chart.Y2AxisData.Count);
+			ArrayList newY2AxisData = new ArrayList(chart.Y2AxisData.Count);
 
 			AxisData ad;
 			double nmbr;
@@ -1730,7 +1730,7 @@ namespace MindFusion.MasterChart
 							ad.Coordinate.X += summarySize.Width;
 							ad.AxisDataBrush = chart.Y2ChartBrushes[brushCounter];
 							ad.Considered = true;
-							newXAxisData.Add(ad);
+							newY2AxisData.Add(ad);
 							coords2[j].Y = ad.Coordinate.Y;
 							// The X value is read from the primary series at the same index; past
 							// its end the last primary X is used.
@@ -1764,7 +1764,7 @@ namespace MindFusion.MasterChart
 						summarySize.Width = maxLabelSize.Width;
 				}
 			}
-			chart.Y2AxisData = newXAxisData;
+			chart.Y2AxisData = newY2AxisData;
 			chart.Y2DataSize.Width = summarySize.Width;
 		}
 

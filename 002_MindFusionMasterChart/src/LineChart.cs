@@ -605,23 +605,23 @@ namespace MindFusion.MasterChart
 		/// </summary>
 		private void drawHorScatter(ArrayList pointIndexes, int lineIndex)
 		{
-			bool isZeroHidden = false;
+			bool isShown = false;
 
 			Line line = (Line)this.lines[lineIndex];
 
 			// sin 45°, about 0.707, scales the vertical part of the 45° depth offset.
-			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float sinus = (float)Math.Sin(45 * Math.PI/180);
 						
 			for (int i = 0; i < pointIndexes.Count; i++)
 			{
 				PointF point = line.coords[(int)pointIndexes[i]];
 
-				isZeroHidden = false;
+				isShown = false;
 
 				// A point lying exactly on the X axis is treated as an absent value and not drawn,
 				// unless the line was flagged as really containing zero.
 				if (point.Y != XAxis_StartCoord.Y || line.containsZero)
-					isZeroHidden = true;
+					isShown = true;
 
 				if ((lineType & LineTypes.Area3D) > 0)
 				{
@@ -629,16 +629,16 @@ namespace MindFusion.MasterChart
 					// front; the last series stays in place. Example: 3 lines, depth 10, series 0
 					// moves 10 right and about 7.07 up.
 					point.X += ((this.lines.Count - 1 - lineIndex) * depth3D)/2;
-					point.Y -= (((this.lines.Count - 1 - lineIndex) * depth3D)/2) * speed;
+					point.Y -= (((this.lines.Count - 1 - lineIndex) * depth3D)/2) * sinus;
 				}
 
-				if (isZeroHidden && (lineType & LineTypes.XYScatter) > 0)
+				if (isShown && (lineType & LineTypes.XYScatter) > 0)
 					drawLinePoint(point, lineIndex, (int)pointIndexes[i]);				
 
-				if (isZeroHidden == true && (lineType & LineTypes.XScatter) > 0)
+				if (isShown == true && (lineType & LineTypes.XScatter) > 0)
 					drawLinePoint(new PointF(point.X, XAxis_StartCoord.Y), lineIndex, (int)pointIndexes[i]);
 
-				if (isZeroHidden == true && (lineType & LineTypes.YScatter) > 0)
+				if (isShown == true && (lineType & LineTypes.YScatter) > 0)
 					drawLinePoint(new PointF(YAxis_StartCoord.X, point.Y), lineIndex, (int)pointIndexes[i]);
 			}
 		}
@@ -648,36 +648,36 @@ namespace MindFusion.MasterChart
 		/// </summary>
 		private void drawVertScatter(ArrayList pointIndexes, int lineIndex)
 		{
-			bool isZeroHidden = false;
+			bool isShown = false;
 
 			Line line = (Line)this.lines[lineIndex];
 
-			float speed = (float)Math.Sin(45 * Math.PI/180);			
+			float sinus = (float)Math.Sin(45 * Math.PI/180);			
 
 			for (int i = 0; i < pointIndexes.Count; i++)
 			{
 				PointF point = line.coords[(int)pointIndexes[i]];
 
-				isZeroHidden = false;
+				isShown = false;
 
 				// A point lying exactly on the Y axis is treated as absent and skipped, unless the
 				// line is flagged as containing zero.
 				if (point.X != YAxis_StartCoord.X || line.containsZero)
-					isZeroHidden = true;				
+					isShown = true;				
 
 				if ((lineType & LineTypes.Area3D) > 0)
 				{
 					point.X += ((this.lines.Count - 1 - lineIndex) * depth3D)/2;
-					point.Y -= (((this.lines.Count - 1 - lineIndex) * depth3D)/2) * speed;	
+					point.Y -= (((this.lines.Count - 1 - lineIndex) * depth3D)/2) * sinus;	
 				}
 			
-				if (isZeroHidden && (lineType & LineTypes.XYScatter) > 0)
+				if (isShown && (lineType & LineTypes.XYScatter) > 0)
 					drawLinePoint(point, lineIndex, (int)pointIndexes[i]);				
 
-				if (isZeroHidden == true && (lineType & LineTypes.XScatter) > 0)
+				if (isShown == true && (lineType & LineTypes.XScatter) > 0)
 					drawLinePoint(new PointF(point.X, XAxis_StartCoord.Y), lineIndex, (int)pointIndexes[i]);
 
-				if (isZeroHidden == true && (lineType & LineTypes.YScatter) > 0)
+				if (isShown == true && (lineType & LineTypes.YScatter) > 0)
 					drawLinePoint(new PointF(YAxis_StartCoord.X, point.Y), lineIndex, (int)pointIndexes[i]);
 			}
 		}
@@ -735,7 +735,7 @@ namespace MindFusion.MasterChart
 			
 			System.Drawing.Pen pen = line.pen.CreateGdiPen(ChartRect);
 
-			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float sinus = (float)Math.Sin(45 * Math.PI/180);
 
 			PointF[] points = new PointF[indexes.Count];
 			for (int i = 0; i < indexes.Count; i++)
@@ -745,7 +745,7 @@ namespace MindFusion.MasterChart
 				if ((lineType & LineTypes.Area3D) > 0)
 				{	
 					cur.X += ((lines.Count - 1 - lineIndex)*depth3D)/2; 
-					cur.Y -= (((lines.Count - 1 - lineIndex)*depth3D)/2) * speed;
+					cur.Y -= (((lines.Count - 1 - lineIndex)*depth3D)/2) * sinus;
 				}
 				
 				points[i] = cur;
@@ -767,7 +767,7 @@ namespace MindFusion.MasterChart
 			
 			System.Drawing.Pen pen = line.pen.CreateGdiPen(ChartRect);
 
-			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float sinus = (float)Math.Sin(45 * Math.PI/180);
 
 			PointF[] points = new PointF[indexes.Count];
 
@@ -778,7 +778,7 @@ namespace MindFusion.MasterChart
 				if ((lineType & LineTypes.Area3D) > 0)
 				{	
 					cur.X += ((lines.Count - 1 - lineIndex)*depth3D)/2; 
-					cur.Y -= (((lines.Count - 1 - lineIndex)*depth3D)/2) * speed;
+					cur.Y -= (((lines.Count - 1 - lineIndex)*depth3D)/2) * sinus;
 				}
 				
 				points[i] = cur;
@@ -836,7 +836,7 @@ namespace MindFusion.MasterChart
 
 			Line line = (Line)this.lines[lineIndex];
 
-			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float sinus = (float)Math.Sin(45 * Math.PI/180);
 			float shift = 0;
 			if ((lineType & LineTypes.Area3D) > 0)
 				shift = ((lines.Count - 1 - lineIndex)*depth3D)/2;
@@ -846,14 +846,14 @@ namespace MindFusion.MasterChart
 			{
 				points[i] = line.coords[(int)indexes[i]];
 				points[i].X += shift;
-				points[i].Y -= shift * speed;
+				points[i].Y -= shift * sinus;
 			}
 
 			// The area is closed along the axis from the last point back to the first one.
 			if (toXAxis)
 			{
-				points[indexes.Count] = new PointF(points[indexes.Count - 1].X, XAxis_StartCoord.Y - shift * speed);
-				points[indexes.Count + 1] = new PointF(points[0].X, XAxis_StartCoord.Y - shift * speed);
+				points[indexes.Count] = new PointF(points[indexes.Count - 1].X, XAxis_StartCoord.Y - shift * sinus);
+				points[indexes.Count + 1] = new PointF(points[0].X, XAxis_StartCoord.Y - shift * sinus);
 			}
 			else
 			{
@@ -870,8 +870,8 @@ namespace MindFusion.MasterChart
 				{
 					PointF a = points[i];
 					PointF b = points[(i + 1) % points.Length];
-					g.FillPolygon(brush, new PointF[] {a, b, new PointF(b.X + depth, b.Y - depth * speed),
-						new PointF(a.X + depth, a.Y - depth * speed)});
+					g.FillPolygon(brush, new PointF[] {a, b, new PointF(b.X + depth, b.Y - depth * sinus),
+						new PointF(a.X + depth, a.Y - depth * sinus)});
 				}
 			}
 			else
@@ -891,7 +891,7 @@ namespace MindFusion.MasterChart
 			System.Drawing.Brush brush = line.brush.CreateGdiBrush(ChartRect);
 			System.Drawing.Pen pen = line.pen.CreateGdiPen(ChartRect);
 
-			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float sinus = (float)Math.Sin(45 * Math.PI/180);
 			float shift = 0;
 			if ((lineType & LineTypes.Area3D) > 0)
 				shift = ((lines.Count - 1 - lineIndex)*depth3D)/2;
@@ -901,11 +901,11 @@ namespace MindFusion.MasterChart
 			{
 				PointF a = line.coords[(int)indexes[i]];
 				PointF b = line.coords[(int)indexes[i + 1]];
-				a = new PointF(a.X + shift, a.Y - shift * speed);
-				b = new PointF(b.X + shift, b.Y - shift * speed);
+				a = new PointF(a.X + shift, a.Y - shift * sinus);
+				b = new PointF(b.X + shift, b.Y - shift * sinus);
 
-				PointF[] band = new PointF[] {a, b, new PointF(b.X + depth, b.Y - depth * speed),
-					new PointF(a.X + depth, a.Y - depth * speed)};
+				PointF[] band = new PointF[] {a, b, new PointF(b.X + depth, b.Y - depth * sinus),
+					new PointF(a.X + depth, a.Y - depth * sinus)};
 				g.FillPolygon(brush, band);
 				g.DrawPolygon(pen, band);
 			}
@@ -1009,12 +1009,12 @@ namespace MindFusion.MasterChart
 			{
 				line = (Line)lines[i];
 				
-				ArrayList leftOnly = new ArrayList(line.coords.Length);
+				ArrayList rightOnly = new ArrayList(line.coords.Length);
 				for (int j = 0; j < line.coords.Length; j++)
 					if (line.coords[j].X >= YAxis_StartCoord.X)
-						leftOnly.Add(j);
+						rightOnly.Add(j);
 
-				leftSides.Add(leftOnly);
+				leftSides.Add(rightOnly);
 			}
 
 			if ((lineType & LineTypes.Stacked3DArea) > 0)
@@ -1409,7 +1409,7 @@ namespace MindFusion.MasterChart
 		/// </summary>
 		private void drawAxisSlab(PointF start, PointF end, int index)
 		{
-			float speed = (float)Math.Sin(45 * Math.PI/180);
+			float sinus = (float)Math.Sin(45 * Math.PI/180);
 			float depth = depth3D/2;
 
 			int position = 0;
@@ -1417,10 +1417,10 @@ namespace MindFusion.MasterChart
 				position = this.lines.Count - index - 1;
 
 			PointF[] slab = new PointF[] {
-				new PointF(start.X + position * depth, start.Y - position * depth * speed),
-				new PointF(end.X + position * depth, end.Y - position * depth * speed),
-				new PointF(end.X + (position + 1) * depth, end.Y - (position + 1) * depth * speed),
-				new PointF(start.X + (position + 1) * depth, start.Y - (position + 1) * depth * speed)};
+				new PointF(start.X + position * depth, start.Y - position * depth * sinus),
+				new PointF(end.X + position * depth, end.Y - position * depth * sinus),
+				new PointF(end.X + (position + 1) * depth, end.Y - (position + 1) * depth * sinus),
+				new PointF(start.X + (position + 1) * depth, start.Y - (position + 1) * depth * sinus)};
 
 			System.Drawing.Brush brush = shadowBrush.CreateGdiBrush(ChartRect);
 			System.Drawing.Pen pen = axisPen.CreateGdiPen(ChartRect);
@@ -1434,7 +1434,7 @@ namespace MindFusion.MasterChart
 
 		private void drawHorizontalGridAxis(bool leftPart, int areaIndex)
 		{
-			float speed = (float)Math.Sin(45 * Math.PI/180);			
+			float sinus = (float)Math.Sin(45 * Math.PI/180);			
 
 			int position = 0;
 
@@ -1454,16 +1454,16 @@ namespace MindFusion.MasterChart
 				if (cur.X < YAxis_StartCoord.X && leftPart == true)
 				{ 
 					PointF start = new PointF(cur.X + (position * depth3D)/2, 
-						XAxis_StartCoord.Y - (position * speed * depth3D)/2);
+						XAxis_StartCoord.Y - (position * sinus * depth3D)/2);
 
-					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (speed * depth3D)/2));	
+					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (sinus * depth3D)/2));	
 				}
 				else if (cur.X > YAxis_StartCoord.X && leftPart == false)
 				{
 					PointF start = new PointF(cur.X + (position * depth3D)/2,
-						XAxis_StartCoord.Y - (position * speed * depth3D)/2);
+						XAxis_StartCoord.Y - (position * sinus * depth3D)/2);
 
-					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (speed * depth3D)/2));						
+					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (sinus * depth3D)/2));						
 				}				
 			}
 
@@ -1492,7 +1492,7 @@ namespace MindFusion.MasterChart
 			else
 				over = 0;
 
-			over *= speed;
+			over *= sinus;
 
 			if (over > 0)
 			{
@@ -1500,20 +1500,20 @@ namespace MindFusion.MasterChart
 				// calls for each series do not draw the same line twice.
 				while (over * i2 <= toDraw)
 				{
-					if (XAxis_StartCoord.Y - (over * i2 * speed) <= XAxis_StartCoord.Y - (((depth3D/2) * (position)) * speed) &&
-						XAxis_StartCoord.Y - (over * i2 * speed) > XAxis_StartCoord.Y - (((depth3D/2) * (position + 1)) * speed))
+					if (XAxis_StartCoord.Y - (over * i2 * sinus) <= XAxis_StartCoord.Y - (((depth3D/2) * (position)) * sinus) &&
+						XAxis_StartCoord.Y - (over * i2 * sinus) > XAxis_StartCoord.Y - (((depth3D/2) * (position + 1)) * sinus))
 					{
 						if (leftPart)
 						{
 							PointF point = new PointF(XAxis_StartCoord.X + over * i2, 
-								XAxis_StartCoord.Y - (over * i2 * speed));
+								XAxis_StartCoord.Y - (over * i2 * sinus));
 							
 							g.DrawLine(pen, point, new PointF(zeroCoord.X + over * i2, point.Y));
 						}
 						else
 						{
 							PointF point = new PointF(zeroCoord.X + over * i2,
-								XAxis_StartCoord.Y - (over * i2 * speed));
+								XAxis_StartCoord.Y - (over * i2 * sinus));
 
 							g.DrawLine(pen, point, new PointF(XAxis_StartCoord.X + xAxisLengthCalc + over * i2, point.Y));
 						}
@@ -1527,7 +1527,7 @@ namespace MindFusion.MasterChart
 
 		private void drawVerticalGridAxis(bool bottomPart, int areaIndex)
 		{
-			float speed = (float)Math.Sin(45 * Math.PI/180);			
+			float sinus = (float)Math.Sin(45 * Math.PI/180);			
 
 			int position = 0;
 
@@ -1545,16 +1545,16 @@ namespace MindFusion.MasterChart
 				if (cur.Y > XAxis_StartCoord.Y && bottomPart == true)
 				{ 
 					PointF start = new PointF(YAxis_StartCoord.X + (position * depth3D)/2, 
-						cur.Y - (position * speed * depth3D)/2);
+						cur.Y - (position * sinus * depth3D)/2);
 					
-					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (speed * depth3D)/2));
+					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (sinus * depth3D)/2));
 				}
 				else if (cur.Y < XAxis_StartCoord.Y && bottomPart == false)
 				{
 					PointF start = new PointF(YAxis_StartCoord.X + (position * depth3D)/2,
-						cur.Y - (position * speed * depth3D)/2);
+						cur.Y - (position * sinus * depth3D)/2);
 
-					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (speed * depth3D)/2));
+					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (sinus * depth3D)/2));
 				}				
 			}
 
@@ -1581,7 +1581,7 @@ namespace MindFusion.MasterChart
 			else
 				over = 0;
 
-			over *= speed;
+			over *= sinus;
             
 			if (over > 0)
 			{
@@ -1593,16 +1593,16 @@ namespace MindFusion.MasterChart
 						if (bottomPart)
 						{
 							PointF point = new PointF(zeroCoord.X + over * i2, 
-								zeroCoord.Y - (over * i2 * speed));
+								zeroCoord.Y - (over * i2 * sinus));
 
-							g.DrawLine(pen, point, new PointF(point.X, YAxis_StartCoord.Y + yAxisLengthCalc - over * i2 * speed));
+							g.DrawLine(pen, point, new PointF(point.X, YAxis_StartCoord.Y + yAxisLengthCalc - over * i2 * sinus));
 						}
 						else
 						{							
 							PointF point = new PointF(YAxis_StartCoord.X + over * i2,
-								YAxis_StartCoord.Y - (over * i2 * speed));
+								YAxis_StartCoord.Y - (over * i2 * sinus));
 
-							g.DrawLine(pen, point, new PointF(point.X, zeroCoord.Y - (over * i2 * speed)));
+							g.DrawLine(pen, point, new PointF(point.X, zeroCoord.Y - (over * i2 * sinus)));
 
 						}
 					}
@@ -1616,7 +1616,7 @@ namespace MindFusion.MasterChart
 
 		private void drawVerticalGridAxisY2(bool bottomPart, int areaIndex)
 		{
-			float speed = (float)Math.Sin(45 * Math.PI/180);			
+			float sinus = (float)Math.Sin(45 * Math.PI/180);			
 
 			int position = 0;
 
@@ -1634,16 +1634,16 @@ namespace MindFusion.MasterChart
 				if (cur.Y > XAxis_StartCoord.Y && bottomPart == true)
 				{ 
 					PointF start = new PointF(Y2Axis_StartCoord.X + (position * depth3D)/2, 
-						cur.Y - (position * speed * depth3D)/2);
+						cur.Y - (position * sinus * depth3D)/2);
 
-					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (speed * depth3D)/2));					
+					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (sinus * depth3D)/2));					
 				}
 				else if (cur.Y < XAxis_StartCoord.Y && bottomPart == false)
 				{
 					PointF start = new PointF(Y2Axis_StartCoord.X + (position * depth3D)/2,
-						cur.Y - (position * speed * depth3D)/2);
+						cur.Y - (position * sinus * depth3D)/2);
 
-					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (speed * depth3D)/2));	
+					g.DrawLine(pen, start, new PointF(start.X + (depth3D/2), start.Y - (sinus * depth3D)/2));	
 				}				
 			}
 
@@ -1670,7 +1670,7 @@ namespace MindFusion.MasterChart
 			else
 				over = 0;
 
-			over *= speed;
+			over *= sinus;
 			
 			if (over > 0)
 			{
@@ -1682,16 +1682,16 @@ namespace MindFusion.MasterChart
 						if (bottomPart)
 						{
 							PointF point = new PointF(Y2Axis_StartCoord.X + over * i2, 
-								zeroCoord.Y - (over * i2 * speed));
+								zeroCoord.Y - (over * i2 * sinus));
 							
-							g.DrawLine(pen, point, new PointF(point.X, Y2Axis_StartCoord.Y + yAxisLengthCalc - over * i2 * speed));							
+							g.DrawLine(pen, point, new PointF(point.X, Y2Axis_StartCoord.Y + yAxisLengthCalc - over * i2 * sinus));							
 						}
 						else
 						{							
 							PointF point = new PointF(Y2Axis_StartCoord.X + over * i2,
-								Y2Axis_StartCoord.Y - (over * i2 * speed));
+								Y2Axis_StartCoord.Y - (over * i2 * sinus));
 							
-							g.DrawLine(pen, point, new PointF(point.X, zeroCoord.Y - (over * i2 * speed)));
+							g.DrawLine(pen, point, new PointF(point.X, zeroCoord.Y - (over * i2 * sinus)));
 						}
 					}
 
@@ -1744,7 +1744,7 @@ namespace MindFusion.MasterChart
 
 			if ((depth3D > 0))
 			{
-				float speed = (float)Math.Sin(45 * Math.PI/180);
+				float sinus = (float)Math.Sin(45 * Math.PI/180);
 
 				int how = 1;
 				// For Area3D the chart background moves back by one depth step per series,
@@ -1758,7 +1758,7 @@ namespace MindFusion.MasterChart
 				}
                     
 				myRect.X += (depth3D/2) * how;
-				myRect.Y -= (depth3D/2) * speed * how;
+				myRect.Y -= (depth3D/2) * sinus * how;
 			}
 
 			System.Drawing.Brush fillBrush = chartBackgroundBrush.CreateGdiBrush(ChartRect);

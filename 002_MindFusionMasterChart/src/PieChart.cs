@@ -1883,7 +1883,7 @@ namespace MindFusion.MasterChart
 
 			tempPie.initializePie();
 
-			double penX =  0;
+			double hiddenAngle =  0;
 
 			double piecesStartAngle = 0;
 
@@ -1918,24 +1918,24 @@ namespace MindFusion.MasterChart
 					tempPiePiece = (PiePiece)tempPie.PiePieces[pieceCount];
 
 					
-					penX = 0;
+					hiddenAngle = 0;
 
 					// Only pieces starting in the front half, from 0 to 180 degrees, get a visible
-					// wall. Any part past 180 is cut off by penX.
+					// wall. Any part past 180 is cut off by hiddenAngle.
 					if (piecesStartAngle <= 180 || pieceCount==0)
 					{
 						if ((piecesStartAngle + tempPiePiece.Angle) > 180)
 						{
-							// With a start of 150 and a sweep of 60, penX is 30, so the wall
+							// With a start of 150 and a sweep of 60, hiddenAngle is 30, so the wall
 							// covers only 150 to 180.
-							penX = piecesStartAngle + tempPiePiece.Angle - 180;
+							hiddenAngle = piecesStartAngle + tempPiePiece.Angle - 180;
 						}
 
 						GraphicsPath outerCircle = new GraphicsPath();
 
 						outerCircle.StartFigure();
 						
-						outerCircle.AddArc(CParent, (float)piecesStartAngle, (float)(tempPiePiece.Angle - penX));
+						outerCircle.AddArc(CParent, (float)piecesStartAngle, (float)(tempPiePiece.Angle - hiddenAngle));
 
 
 						outerCircle.Reverse();
@@ -1954,7 +1954,7 @@ namespace MindFusion.MasterChart
 						outerCircle.AddArc(tempPie.PieLeftCorner.X, 
 							tempPie.PieLeftCorner.Y + tempPie.Pie3DThickness,
 							pieRadius, radiusRatio2, (float)piecesStartAngle,
-							(float)(tempPiePiece.Angle - penX));
+							(float)(tempPiePiece.Angle - hiddenAngle));
 				
 						outerCircle.CloseFigure();
 

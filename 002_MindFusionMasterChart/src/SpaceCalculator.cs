@@ -399,11 +399,11 @@ namespace MindFusion.MasterChart
 			else
 			{
 				// Vertical correction
-				float x = (float)(Math.Sin( 0.7853981633974483 ));
+				float sinus = (float)(Math.Sin( 0.7853981633974483 ));
 				legCoords.X += rightSpace;
 				// Lifts the legend by the vertical part of the 3D depth so it lines up with the
 				// raised back plane.
-				legCoords.Y -= chart.depth3DSpace * x;
+				legCoords.Y -= chart.depth3DSpace * sinus;
 
 				// Beside the plot the full legend width plus the 20 pixel border is always added.
 				chart.size.Width += (float)(legend.Size.Width);
@@ -1009,32 +1009,32 @@ namespace MindFusion.MasterChart
 						chart.yDataType == DataType.Positive )
 					{
 						top = chart.yExplLabelsSize.Height;
-						// The horizontal gap from the X axis start to the Y axis, despite the
-						// name; only Y label width beyond it needs left space.
-						float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-						if ( chart.yExplLabelsSize.Width > axisFreeSpaceTop )
-							space = chart.yExplLabelsSize.Width - axisFreeSpaceTop;
+						// The horizontal gap from the X axis start to the Y axis; only Y label
+						// width beyond it needs left space.
+						float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
+						if ( chart.yExplLabelsSize.Width > axisFreeSpaceHorizontal )
+							space = chart.yExplLabelsSize.Width - axisFreeSpaceHorizontal;
 						if ( chart.YDataSize.Width > chart.yExplLabelsSize.Width )
-							space = chart.YDataSize.Width - axisFreeSpaceTop;
+							space = chart.YDataSize.Width - axisFreeSpaceHorizontal;
 					}
 					else if ( chart.xDataType == DataType.Mixed &&
 						chart.yDataType == DataType.Negative )
 					{
 						top = chart.yExplLabelsSize.Height;
-						float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-						if ( chart.yExplLabelsSize.Width > axisFreeSpaceTop )
-							space = chart.yExplLabelsSize.Width - axisFreeSpaceTop;
+						float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
+						if ( chart.yExplLabelsSize.Width > axisFreeSpaceHorizontal )
+							space = chart.yExplLabelsSize.Width - axisFreeSpaceHorizontal;
 						if ( chart.YDataSize.Width > chart.yExplLabelsSize.Width )
-							space = chart.YDataSize.Width - axisFreeSpaceTop;
+							space = chart.YDataSize.Width - axisFreeSpaceHorizontal;
 					}
 					else
 					{
 						top = chart.yExplLabelsSize.Height;
-						float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-						if ( chart.yExplLabelsSize.Width > axisFreeSpaceTop )
-							space = chart.yExplLabelsSize.Width - axisFreeSpaceTop;
+						float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
+						if ( chart.yExplLabelsSize.Width > axisFreeSpaceHorizontal )
+							space = chart.yExplLabelsSize.Width - axisFreeSpaceHorizontal;
 						if ( chart.YDataSize.Width > chart.yExplLabelsSize.Width )
-							space = chart.YDataSize.Width - axisFreeSpaceTop;
+							space = chart.YDataSize.Width - axisFreeSpaceHorizontal;
 					}
 				}
 			}
@@ -1115,9 +1115,9 @@ namespace MindFusion.MasterChart
 				}
 				else if ( chart.xDataType == DataType.Mixed && chart.yDataType == DataType.Positive )
 				{
-					float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-					if ( size.Width > axisFreeSpaceTop )
-						space = size.Width - axisFreeSpaceTop;
+					float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
+					if ( size.Width > axisFreeSpaceHorizontal )
+						space = size.Width - axisFreeSpaceHorizontal;
 					if ( size.Height > chart.yAxisLengthCalc )
 					{
 						float height = size.Height - chart.yAxisLengthCalc;
@@ -1127,9 +1127,9 @@ namespace MindFusion.MasterChart
 				}
 				else if ( chart.xDataType == DataType.Mixed && chart.yDataType == DataType.Negative )
 				{
-					float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-					if ( size.Width > axisFreeSpaceTop )
-						space = size.Width - axisFreeSpaceTop;
+					float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
+					if ( size.Width > axisFreeSpaceHorizontal )
+						space = size.Width - axisFreeSpaceHorizontal;
 					if ( size.Height > chart.yAxisLengthCalc )
 					{
 						float height = size.Height - chart.yAxisLengthCalc;
@@ -1139,9 +1139,9 @@ namespace MindFusion.MasterChart
 				}
 				else
 				{
-					float axisFreeSpaceTop = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
-					if ( size.Width > axisFreeSpaceTop )
-						space = size.Width - axisFreeSpaceTop;
+					float axisFreeSpaceHorizontal = chart.YAxis_StartCoord.X - chart.XAxis_StartCoord.X;
+					if ( size.Width > axisFreeSpaceHorizontal )
+						space = size.Width - axisFreeSpaceHorizontal;
 					if ( size.Height > chart.yAxisLengthCalc )
 					{
 						float height = size.Height - chart.yAxisLengthCalc;
