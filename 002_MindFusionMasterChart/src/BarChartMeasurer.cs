@@ -1446,9 +1446,9 @@ namespace MindFusion.MasterChart
 			// Summary charts stack one depth layer per series, per summary value and per custom
 			// summary, so the space scales with that total.
 			if(sumType && chart.Horizontal)
-				chart.depth3DSpace *= chart.XData.Count + ((ICollection)chart.SummaryValues).Count + chart.customSummaries.Count;
+				chart.depth3DSpace *= chart.XData.Count + chart.SummaryValues.Count + chart.customSummaries.Count;
 			else if(sumType && !chart.Horizontal)
-				chart.depth3DSpace *= chart.YData.Count + ((ICollection)chart.SummaryValues).Count + chart.customSummaries.Count;
+				chart.depth3DSpace *= chart.YData.Count + chart.SummaryValues.Count + chart.customSummaries.Count;
 			// Depth is drawn at 45 degrees, so the top gains depth times sin 45°, about 0.707. A
 			// depth of 20 adds 10 to the right and about 7.07 to the top.
 			float d = (float)Math.Sin(Math.PI/4);

@@ -1341,7 +1341,7 @@ namespace MindFusion.MasterChart
 					// Rotated X labels are drawn by translating to the anchor and rotating the
 					// Graphics. Save and Restore return the transform for the next label.
 					g.TranslateTransform(zeroCoord.X, zeroCoord.Y );
-					(g).RotateTransform(xAxisSettings.RotationAngle);
+					g.RotateTransform(xAxisSettings.RotationAngle);
 					
 					g.DrawString(formatNumber(0, AxisType.XAxis), this.labelFont, myBrush, new PointF(0, this.labelFont.GetHeight()/2), myFormat);
 					g.Restore(myState);
@@ -1398,8 +1398,8 @@ namespace MindFusion.MasterChart
 					{
 						System.Drawing.Drawing2D.GraphicsState myState=null;
 						myState=g.Save();
-						(g).TranslateTransform(axisData.Coordinate.X, axisData.Coordinate.Y );
-						(g).RotateTransform(xAxisSettings.RotationAngle);
+						g.TranslateTransform(axisData.Coordinate.X, axisData.Coordinate.Y );
+						g.RotateTransform(xAxisSettings.RotationAngle);
 						if(axisData.Number!=0)
 							g.DrawString(axisData.Text, this.labelFont, myBrush, new PointF(0, this.labelFont.GetHeight()/2), myFormat1);
 						g.Restore(myState);
@@ -1470,8 +1470,8 @@ namespace MindFusion.MasterChart
 					{
 						System.Drawing.Drawing2D.GraphicsState myState=null;
 						myState=g.Save();
-						(g).TranslateTransform(axisData.Coordinate.X, axisData.Coordinate.Y );
-						(g).RotateTransform(xAxisSettings.RotationAngle);
+						g.TranslateTransform(axisData.Coordinate.X, axisData.Coordinate.Y );
+						g.RotateTransform(xAxisSettings.RotationAngle);
 						g.DrawString(axisData.Text, this.labelFont, myBrush, new PointF(0, this.labelFont.GetHeight()/2), myFormat1);
 						g.Restore(myState);
 					}
@@ -1543,8 +1543,8 @@ namespace MindFusion.MasterChart
 					{
 						System.Drawing.Drawing2D.GraphicsState myState=null;
 						myState=g.Save();
-						(g).TranslateTransform(axisData.Coordinate.X, axisData.Coordinate.Y );
-						(g).RotateTransform(xAxisSettings.RotationAngle);
+						g.TranslateTransform(axisData.Coordinate.X, axisData.Coordinate.Y );
+						g.RotateTransform(xAxisSettings.RotationAngle);
 						g.DrawString(axisData.Text, this.labelFont, myBrush, new PointF(0, this.labelFont.GetHeight()/2), myFormat1);
 						g.Restore(myState);
 					}
@@ -2358,7 +2358,7 @@ namespace MindFusion.MasterChart
 			{
 				PointF labelPoint = (PointF)legend.LabelsTopLeftPoints[i];
 				RectangleF brushRect = new RectangleF(labelPoint.X, labelPoint.Y, legend.SquareHeight, legend.SquareHeight);
-				System.Drawing.Brush fillingBrush = ((Brush)legend.Brushes[i]).CreateGdiBrush(brushRect);
+				System.Drawing.Brush fillingBrush = legend.Brushes[i].CreateGdiBrush(brushRect);
 				g.FillRectangle(fillingBrush, brushRect);
 				g.DrawRectangle(drawingPen, labelPoint.X, labelPoint.Y, legend.SquareHeight, legend.SquareHeight);
 

@@ -298,11 +298,11 @@ namespace MindFusion.MasterChart
 			else if(axisType == AxisType.Y2Axis && chart.Y2AxisSettings.AxisLabelType == AxisLabelType.Empty)
 				theLength = (float)Math.Abs((double) data[data.Count - 1]);
 			else if(axisType == AxisType.XAxis)
-				theLength = (float)(data.Count * (chart.XDataSize.Width + 10f));
+				theLength = data.Count * (chart.XDataSize.Width + 10f);
 			else if(axisType == AxisType.YAxis)
-				theLength = (float)(data.Count * (chart.YDataSize.Height + 10f));
+				theLength = data.Count * (chart.YDataSize.Height + 10f);
 			else if(axisType == AxisType.Y2Axis)
-				theLength = (float)(data.Count * (chart.Y2DataSize.Height + 10f));
+				theLength = data.Count * (chart.Y2DataSize.Height + 10f);
 			return theLength;
 		}
 		/// <summary>
@@ -2113,7 +2113,7 @@ namespace MindFusion.MasterChart
                 // lost, so the sum width + height stays the same. For example, width 60, height 12
                 // and angle 45 give tmpW 30 and tmpH 42. Angle 0 leaves 60 by 12, and angle 90
                 // gives 12 by 60.
-                float tmpW = (float)(textSize.Width * (90-angle)/90);
+                float tmpW = textSize.Width * (90-angle)/90;
                 if(tmpW < textSize.Height)
                     tmpW = textSize.Height;
 				
@@ -2166,7 +2166,7 @@ namespace MindFusion.MasterChart
 
 					// Custom X labels get the same rotation estimate as numeric X labels, so that
 					// rotated captions reserve height under the axis.
-					float tmpW = (float)(textSize.Width * (90-angle)/90);
+					float tmpW = textSize.Width * (90-angle)/90;
 					if(tmpW < textSize.Height)
 						tmpW = textSize.Height;
 
@@ -2206,7 +2206,7 @@ namespace MindFusion.MasterChart
 
                     // Date X labels are rotated the same way, so every X label type reserves space
                     // consistently for a given RotationAngle.
-                    float tmpW = (float)(textSize.Width * (90-angle)/90);
+                    float tmpW = textSize.Width * (90-angle)/90;
                     if(tmpW < textSize.Height)
                         tmpW = textSize.Height;
 				
@@ -2521,7 +2521,7 @@ namespace MindFusion.MasterChart
 						// This uses the same width-to-height shift as calculateLongestTextSize,
 						// but only when angle is positive. Width 80, height 14 and angle 30 give
 						// tmpW 53.3 and tmpH 40.7.
-						float tmpW = (float)(measurements.Width * (90-angle)/90);
+						float tmpW = measurements.Width * (90-angle)/90;
 						if(tmpW < measurements.Height)
 							tmpW = measurements.Height;
 

@@ -1484,7 +1484,7 @@ namespace MindFusion.MasterChart
 				{
 					// With a scale grid the spacing is the distance between the first two axis
 					// ticks; with fewer than two ticks over stays 0 and no depth lines are drawn.
-					over = Math.Abs(((PointF)((AxisData)YAxis_AxisData[1]).Coordinate).Y - ((PointF)((AxisData)YAxis_AxisData[0]).Coordinate).Y);				
+					over = Math.Abs(((AxisData)YAxis_AxisData[1]).Coordinate.Y - ((AxisData)YAxis_AxisData[0]).Coordinate.Y);				
 				}
 			}
 			else if (gridType == GridType.Crossed)
@@ -1573,7 +1573,7 @@ namespace MindFusion.MasterChart
 			{
 				if (XAxis_AxisData.Count > 1)
 				{
-					over = Math.Abs(((PointF)((AxisData)XAxis_AxisData[1]).Coordinate).X - ((PointF)((AxisData)XAxis_AxisData[0]).Coordinate).X);						
+					over = Math.Abs(((AxisData)XAxis_AxisData[1]).Coordinate.X - ((AxisData)XAxis_AxisData[0]).Coordinate.X);						
 				}
 			}
 			else if (gridType == GridType.Crossed)
@@ -1662,7 +1662,7 @@ namespace MindFusion.MasterChart
 			{
 				if (XAxis_AxisData.Count > 1)
 				{
-					over = Math.Abs(((PointF)((AxisData)XAxis_AxisData[1]).Coordinate).X - ((PointF)((AxisData)XAxis_AxisData[0]).Coordinate).X);						
+					over = Math.Abs(((AxisData)XAxis_AxisData[1]).Coordinate.X - ((AxisData)XAxis_AxisData[0]).Coordinate.X);						
 				}
 			}
 			else if (gridType == GridType.Crossed)

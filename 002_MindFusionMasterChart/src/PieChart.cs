@@ -1559,7 +1559,7 @@ namespace MindFusion.MasterChart
 				}
 
 				#region create pies
-				for (int pieceCount = 0; pieceCount < (int)tempPie.PiePieces.Count; pieceCount++)
+				for (int pieceCount = 0; pieceCount < tempPie.PiePieces.Count; pieceCount++)
 				{
 					tempPiePiece = (PiePiece)tempPie.PiePieces[pieceCount];
 

@@ -406,7 +406,7 @@ namespace MindFusion.MasterChart
 				legCoords.Y -= chart.depth3DSpace * sinus;
 
 				// Beside the plot the full legend width plus the 20 pixel border is always added.
-				chart.size.Width += (float)(legend.Size.Width);
+				chart.size.Width += legend.Size.Width;
 				chart.size.Width += 20;
 			}
 			chart.chartMeasurer.correctLegendCoordsWithOffset(

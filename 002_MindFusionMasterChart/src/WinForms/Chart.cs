@@ -694,7 +694,7 @@ namespace MindFusion.MasterChart.WinForms
 			// the oblique projection of the back wall.
 			if (theChart.depth3DSpace > 0)
 			{
-				float Sin = (float)Math.Sin((double)(Math.PI / 4));
+				float Sin = (float)Math.Sin(Math.PI / 4);
 				rct.X += theChart.depth3DSpace;
 				rct.Y -= theChart.depth3DSpace * Sin; 
 			}
@@ -1674,8 +1674,8 @@ namespace MindFusion.MasterChart.WinForms
 										pict.Size.Width / pict.HorizontalResolution * g.DpiX * g.PageScale,
 										pict.Size.Height / pict.VerticalResolution * g.DpiY * g.PageScale);
 			RectangleF rctImg = rctSrc;
-			float Width = (float)rctImg.Width;
-			float Height = (float)rctImg.Height; 
+			float Width = rctImg.Width;
+			float Height = rctImg.Height; 
             
 			switch (ppos)
 			{
