@@ -2494,15 +2494,12 @@ namespace MindFusion.MasterChart
 
 				for(int i = 0; i < newXData.Count; i++) 
 				{
-					double temp = Double.Parse(newXData[i].ToString());
-					newXData[i] = temp;
+					newXData[i] = Double.Parse(newXData[i].ToString());
 				}
 
-				string temp3;
 				for(int i = 0; i < newLabels.Count; i++) 
 				{
-					temp3 = newLabels[i].ToString();
-					newLabels[i] = temp3;
+					newLabels[i] = newLabels[i].ToString();
 				}
 
 				// check whether the data is usable
@@ -2842,15 +2839,12 @@ namespace MindFusion.MasterChart
 
 				for(int i = 0; i < newYData.Count; i++) 
 				{
-					double temp = Double.Parse(newYData[i].ToString());
-					newYData[i] = temp;
+					newYData[i] = Double.Parse(newYData[i].ToString());
 				}
 
-				string temp3;
 				for(int i = 0; i < newLabels.Count; i++) 
 				{
-					temp3 = newLabels[i].ToString();
-					newLabels[i] = temp3;
+					newLabels[i] = newLabels[i].ToString();
 				}
 
 				// check whether the data is usable
@@ -3149,15 +3143,12 @@ namespace MindFusion.MasterChart
 
 				for(int i = 0; i < newY2Data.Count; i++) 
 				{
-					double temp = Double.Parse(newY2Data[i].ToString());
-					newY2Data[i] = temp;
+					newY2Data[i] = Double.Parse(newY2Data[i].ToString());
 				}
 
-				string temp3;
 				for(int i = 0; i < newLabels.Count; i++) 
 				{
-					temp3 = newLabels[i].ToString();
-					newLabels[i] = temp3;
+					newLabels[i] = newLabels[i].ToString();
 				}
 
 				// check whether the data is usable

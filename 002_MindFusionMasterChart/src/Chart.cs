@@ -767,8 +767,7 @@ namespace MindFusion.MasterChart
 		{
 			// The integer is converted to a double through its string form, so custom values are
 			// always stored as boxed doubles, which the summary code casts back.
-			double summaryValueDit =		double.Parse(summaryValue.ToString());
-			customSummaries.Add(summaryValueDit);
+			customSummaries.Add(double.Parse(summaryValue.ToString()));
 			// The text is stored right after its value. Readers take the list in value-and-text
 			// pairs.
 			if (summaryText!=null)
@@ -806,8 +805,7 @@ namespace MindFusion.MasterChart
 	 	/// <param name="summaryText">text for the info</param>
 		public void AddCustomSummary(long summaryValue, string summaryText)
 		{
-			double summaryValueDit = double.Parse(summaryValue.ToString());
-			customSummaries.Add(summaryValueDit);
+			customSummaries.Add(double.Parse(summaryValue.ToString()));
 			if (summaryText!=null)
 			{
 				customSummaries.Add(summaryText);
@@ -825,8 +823,7 @@ namespace MindFusion.MasterChart
 	 	/// <param name="summaryText">text for the info</param>
 		public void AddCustomSummary(float summaryValue, string summaryText)
 		{
-			double summaryValueDit =		double.Parse(summaryValue.ToString());
-			customSummaries.Add(summaryValueDit);
+			customSummaries.Add(double.Parse(summaryValue.ToString()));
 			if (summaryText!=null)
 			{
 				customSummaries.Add(summaryText);
@@ -2487,8 +2484,7 @@ namespace MindFusion.MasterChart
 				distNum = NumDifference/MinMaxDifference;
 			}
 		
-			float distBetwNums = (float)(distNum * intervalLength);
-			return distBetwNums;
+			return (float)(distNum * intervalLength);
 		}
 
 		/// <summary>
@@ -3164,16 +3160,14 @@ namespace MindFusion.MasterChart
 					// the first item.
 					for(int i=ChBrushes.Count; i<ChPens.Count; i++)
 					{
-						Brush brush= ChBrushes[i-ChBrushes.Count];
-						ChBrushes.Add(brush);
+						ChBrushes.Add(ChBrushes[i-ChBrushes.Count]);
 					}
 				}
 				else
 				{
 					for(int i=ChPens.Count; i<ChBrushes.Count; i++)
 					{
-						Pen pen = ChPens[i-ChPens.Count];
-						ChPens.Add(pen);
+						ChPens.Add(ChPens[i-ChPens.Count]);
 					}
 				}
 			}
@@ -3283,16 +3277,14 @@ namespace MindFusion.MasterChart
 				{
 					for(int i=Y2ChBrushes.Count; i<Y2ChPens.Count; i++)
 					{
-						Brush brush= Y2ChBrushes[i-Y2ChBrushes.Count];
-						Y2ChBrushes.Add(brush);
+						Y2ChBrushes.Add(Y2ChBrushes[i-Y2ChBrushes.Count]);
 					}
 				}
 				else
 				{
 					for(int i=Y2ChPens.Count; i<Y2ChBrushes.Count; i++)
 					{
-						Pen pen = Y2ChPens[i-Y2ChPens.Count];
-						Y2ChPens.Add(pen);
+						Y2ChPens.Add(Y2ChPens[i-Y2ChPens.Count]);
 					}
 				}
 			}
@@ -3355,16 +3347,14 @@ namespace MindFusion.MasterChart
 				{
 					for(int i=this.summaryBrushes.Count; i<this.summaryPens.Count; i++)
 					{
-						Brush brush= this.summaryBrushes[i-this.summaryBrushes.Count];
-						this.summaryBrushes.Add(brush);
+						this.summaryBrushes.Add(this.summaryBrushes[i-this.summaryBrushes.Count]);
 					}
 				}
 				else
 				{
 					for(int i=this.summaryPens.Count; i<this.summaryBrushes.Count; i++)
 					{
-						Pen pen = this.summaryPens[i-this.summaryPens.Count];
-						this.summaryPens.Add(pen);
+						this.summaryPens.Add(this.summaryPens[i-this.summaryPens.Count]);
 					}
 				}
 			}

@@ -2696,8 +2696,7 @@ namespace MindFusion.MasterChart
 					{
 						// Each label is formatted before the span is added, so the first label is
 						// StartDateTime itself.
-						string theAdd = dtStart.ToString(chart.XAxisSettings.DateTimeFormat);
-						tmpDT.Add(theAdd);
+						tmpDT.Add(dtStart.ToString(chart.XAxisSettings.DateTimeFormat));
 						dtStart = dtStart.Add(chart.XAxisSettings.TimeSpan);
 					}
 					chart.xDateTime.Add(tmpDT);
@@ -2745,8 +2744,7 @@ namespace MindFusion.MasterChart
 					ArrayList tmpDT = new ArrayList(tmp.Count);
 					for(int i=0; i<tmp.Count; i++)
 					{
-						string theAdd = dtStart.ToString(chart.YAxisSettings.DateTimeFormat);
-						tmpDT.Add(theAdd);
+						tmpDT.Add(dtStart.ToString(chart.YAxisSettings.DateTimeFormat));
 						dtStart = dtStart.Add(chart.YAxisSettings.TimeSpan);
 					}
 					chart.yDateTime.Add(tmpDT);
@@ -2812,8 +2810,7 @@ namespace MindFusion.MasterChart
 					ArrayList tmpDT = new ArrayList(tmp.Count);
 					for(int i=0; i<tmp.Count; i++)
 					{
-						string theAdd = dtStart.ToString(chart.Y2AxisSettings.DateTimeFormat);
-						tmpDT.Add(theAdd);
+						tmpDT.Add(dtStart.ToString(chart.Y2AxisSettings.DateTimeFormat));
 						dtStart = dtStart.Add(chart.Y2AxisSettings.TimeSpan);
 					}
 					chart.y2DateTime.Add(tmpDT);

@@ -1777,41 +1777,35 @@ namespace MindFusion.MasterChart
 			{
 				// Sizes are normalized to float by reparsing their text; a non-numeric entry
 				// throws FormatException.
-				float value = float.Parse(shapeSizes[i].ToString());
-				shapeSizes[i] =  value;
+				shapeSizes[i] = float.Parse(shapeSizes[i].ToString());
 			}
 
 			for (int i = 0; i < y2ShapeSizes.Count; i++)
 			{
-				float value = float.Parse(y2ShapeSizes[i].ToString());
-				y2ShapeSizes[i] =  value;
+				y2ShapeSizes[i] = float.Parse(y2ShapeSizes[i].ToString());
 			}
 
 			for (int i = 0; i < summaryShapeSizes.Count; i++)
 			{
-				float value = float.Parse(summaryShapeSizes[i].ToString());
-				summaryShapeSizes[i] =  value;
+				summaryShapeSizes[i] = float.Parse(summaryShapeSizes[i].ToString());
 			}
             
 			for (int i = 0; i < shapes.Count; i++)
 			{
-				Type type = shapes[i].GetType();
 				// Any entry that is not a Shape is replaced with a circle.
-				if (type != Type.GetType("MindFusion.MasterChart.Shape"))
+				if (shapes[i].GetType() != Type.GetType("MindFusion.MasterChart.Shape"))
 					shapes[i] = Shape.Circle;				
 			}        
 
 			for (int i = 0; i < y2Shapes.Count; i++)
 			{
-				Type type = y2Shapes[i].GetType();
-				if (type != Type.GetType("MindFusion.MasterChart.Shape"))
+				if (y2Shapes[i].GetType() != Type.GetType("MindFusion.MasterChart.Shape"))
 					y2Shapes[i] = Shape.Circle;				
 			}      
 			
 			for (int i = 0; i < summaryShapes.Count; i++)
 			{
-				Type type = summaryShapes[i].GetType();
-				if (type != Type.GetType("MindFusion.MasterChart.Shape"))
+				if (summaryShapes[i].GetType() != Type.GetType("MindFusion.MasterChart.Shape"))
 					summaryShapes[i] = Shape.Circle;				
 			}    
 		}
@@ -1856,8 +1850,7 @@ namespace MindFusion.MasterChart
 						temp.RemoveAt(j);
 					else
 					{
-						double value = double.Parse(temp[j].ToString());
-						temp[j] =  value;
+						temp[j] = double.Parse(temp[j].ToString());
 					}				
 				}
 			
@@ -1881,8 +1874,7 @@ namespace MindFusion.MasterChart
 						temp.RemoveAt(j);
 					else
 					{
-						double value = double.Parse(temp[j].ToString());
-						temp[j] =  value;
+						temp[j] = double.Parse(temp[j].ToString());
 					}				
 				}   
 
@@ -1906,8 +1898,7 @@ namespace MindFusion.MasterChart
 						temp.RemoveAt(j);
 					else
 					{
-						double value = double.Parse(temp[j].ToString());
-						temp[j] =  value;
+						temp[j] = double.Parse(temp[j].ToString());
 					}				
 				}   
 
@@ -1931,8 +1922,7 @@ namespace MindFusion.MasterChart
 						temp.RemoveAt(j);
 					else
 					{
-						string value = temp[j].ToString();
-						temp[j] =  value;
+						temp[j] = temp[j].ToString();
 					}				
 				}        
 
@@ -1956,8 +1946,7 @@ namespace MindFusion.MasterChart
 						temp.RemoveAt(j);
 					else
 					{
-						string value = temp[j].ToString();
-						temp[j] =  value;
+						temp[j] = temp[j].ToString();
 					}				
 				}        
 
@@ -1981,8 +1970,7 @@ namespace MindFusion.MasterChart
 						temp.RemoveAt(j);
 					else
 					{
-						string value = temp[j].ToString();
-						temp[j] =  value;
+						temp[j] = temp[j].ToString();
 					}				
 				}        
 
@@ -2374,8 +2362,7 @@ namespace MindFusion.MasterChart
 					int count = shapeBrushes.Count;
 					for (int i = shapeBrushes.Count; i < shapePens.Count; i++)
 					{
-						Brush temp = shapeBrushes[i - count];
-						shapeBrushes.Add(temp);
+						shapeBrushes.Add(shapeBrushes[i - count]);
 					}
 				}
 				else
@@ -2384,8 +2371,7 @@ namespace MindFusion.MasterChart
 					int count = shapePens.Count;
 					for (int i = shapePens.Count; i < shapeBrushes.Count; i++)
 					{
-						Pen temp = shapePens[i - count];
-						shapePens.Add(temp);
+						shapePens.Add(shapePens[i - count]);
 					}
 				}
 			}		
@@ -2450,8 +2436,7 @@ namespace MindFusion.MasterChart
 					int count = y2ShapeBrushes.Count;
 					for (int i = y2ShapeBrushes.Count; i < y2ShapePens.Count; i++)
 					{
-						Brush temp = y2ShapeBrushes[i - count];
-						y2ShapeBrushes.Add(temp);
+						y2ShapeBrushes.Add(y2ShapeBrushes[i - count]);
 					}
 				}
 				else
@@ -2459,8 +2444,7 @@ namespace MindFusion.MasterChart
 					int count = y2ShapePens.Count;
 					for (int i = y2ShapePens.Count; i < y2ShapeBrushes.Count; i++)
 					{
-						Pen temp = y2ShapePens[i - count];
-						y2ShapePens.Add(temp);
+						y2ShapePens.Add(y2ShapePens[i - count]);
 					}
 				}
 			}		
@@ -2521,16 +2505,14 @@ namespace MindFusion.MasterChart
 				{                    
 					for (int i = summaryShapeBrushes.Count; i < summaryShapePens.Count; i++)
 					{
-						Brush temp = summaryShapeBrushes[i - summaryShapeBrushes.Count];
-						summaryShapeBrushes.Add(temp);
+						summaryShapeBrushes.Add(summaryShapeBrushes[i - summaryShapeBrushes.Count]);
 					}
 				}
 				else
 				{
 					for (int i = summaryShapePens.Count; i < summaryShapeBrushes.Count; i++)
 					{
-						Pen temp = summaryShapePens[i - summaryShapePens.Count];
-						summaryShapePens.Add(temp);
+						summaryShapePens.Add(summaryShapePens[i - summaryShapePens.Count]);
 					}
 				}
 			}		

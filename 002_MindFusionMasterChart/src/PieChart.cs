@@ -966,7 +966,6 @@ namespace MindFusion.MasterChart
 		private void validateNumericalData()
 		{
 			ArrayList values;
-			double tempValue;
 			
 			// Each removal steps the index back, so a second null in a row is removed too.
 			for (int XPointer = 0; XPointer < xData.Count; XPointer++)
@@ -984,8 +983,7 @@ namespace MindFusion.MasterChart
 
 				for (int PtrValues = 0; PtrValues < values.Count; PtrValues++)
 				{
-					tempValue = System.Double.Parse(values[PtrValues].ToString());
-					values[PtrValues] = tempValue;
+					values[PtrValues] = System.Double.Parse(values[PtrValues].ToString());
 				}
 
 				xData[XPointer] = values;
@@ -1005,8 +1003,7 @@ namespace MindFusion.MasterChart
 
 				for (int rowPtr = 0; rowPtr < values.Count; rowPtr++)
 				{
-					tempValue = System.Double.Parse(values[rowPtr].ToString());
-					values[rowPtr] = tempValue;
+					values[rowPtr] = System.Double.Parse(values[rowPtr].ToString());
 				}
 
 				data[row] = values;
@@ -1027,8 +1024,7 @@ namespace MindFusion.MasterChart
 
 				for (int rowPtr = 0; rowPtr < values.Count; rowPtr++)
 				{
-					tempValue = System.Double.Parse(values[rowPtr].ToString());
-					values[rowPtr] = tempValue;
+					values[rowPtr] = System.Double.Parse(values[rowPtr].ToString());
 				}
 
 				yData[row] = values;
@@ -1057,9 +1053,7 @@ namespace MindFusion.MasterChart
 			{
 				// Entries that are not PieceOut values, such as plain ints, are replaced with
 				// PieceOut.None.
-				Type temp = this.pieceOut[i].GetType();
-
-				if (temp != Type.GetType("MindFusion.MasterChart.PieceOut"))
+				if (this.pieceOut[i].GetType() != Type.GetType("MindFusion.MasterChart.PieceOut"))
 				{
 					this.pieceOut[i] = MindFusion.MasterChart.PieceOut.None;
 				}
@@ -1067,8 +1061,7 @@ namespace MindFusion.MasterChart
 
 			for (int i = 0; i < pie3DThicknesses.Count; i++)
 			{
-				float floatValue = (float)System.Double.Parse(pie3DThicknesses[i].ToString());
-				pie3DThicknesses[i] = floatValue;
+				pie3DThicknesses[i] = (float)System.Double.Parse(pie3DThicknesses[i].ToString());
 			}
 
 			for (int i = 0; i < innerLabelPosition.Count; i++)
@@ -1082,8 +1075,7 @@ namespace MindFusion.MasterChart
 
 			for (int i = 0; i < divisionCoefs.Count; i++)
 			{
-				double doubleValue = System.Double.Parse(divisionCoefs[i].ToString());
-				divisionCoefs[i] = doubleValue;
+				divisionCoefs[i] = System.Double.Parse(divisionCoefs[i].ToString());
 			}
 		}
 		private void prepareLegend()
@@ -1368,8 +1360,7 @@ namespace MindFusion.MasterChart
 
 				for (int index = 0; index < QntPieParts; index++)
 				{
-					double IntValue = Double.Parse(tempPie.PieData[index].ToString());
-					tempPie.PieData[index] = IntValue;
+					tempPie.PieData[index] = Double.Parse(tempPie.PieData[index].ToString());
 				}
 
 				switch (tempPie.PieOuterLabelType)
