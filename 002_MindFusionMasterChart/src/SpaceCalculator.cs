@@ -399,7 +399,7 @@ namespace MindFusion.MasterChart
 			else
 			{
 				// Vertical correction
-				float sinus = (float)(Math.Sin( 0.7853981633974483 ));
+				float sinus = (float)(Math.Sin( Math.PI / 4 ));
 				legCoords.X += rightSpace;
 				// Lifts the legend by the vertical part of the 3D depth so it lines up with the
 				// raised back plane.
