@@ -180,7 +180,6 @@ namespace MindFusion.MasterChart.Tests
 
 			// 3D bars show a shaded face: on the right of vertical bars, on top of horizontal ones
 			FoundBar bar0 = bars[0];
-			int mid = (bar0.Start + bar0.End) / 2;
 			int baseLine = (int)Math.Round(horizontal ? chart.YAxis_StartCoord.X : chart.XAxis_StartCoord.Y);
 			Color face = horizontal
 				? bmp.GetPixel(baseLine + (int)(bar0.Length / 2), Math.Min(bar0.Start, bar0.End) - 3)

@@ -2159,7 +2159,7 @@ namespace MindFusion.MasterChart
 			
 			// Bit 32 is tested on its own. If it is unset, a proportional group keeps its old
 			// radii.
-			if (((int)pieType & 32) > 0)
+			if (((int)pieType & (int)PieTypes.ProportionalGroup) > 0)
 			{ // if a group of pies
 				double[] sumOfPies = new double[pies.Count]; // the sum of the data elements of each pie
 				double pieSum = 0; // the sum of the data elements of currently calculated pie
